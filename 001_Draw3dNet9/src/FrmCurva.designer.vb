@@ -1,0 +1,54 @@
+Partial Class FrmCurva
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents TxtZa As TextBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents TxtYa As TextBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents TxtXa As TextBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Button4 As Button
+    Public WithEvents TxtCampituraOggetti As TextBox
+    Friend WithEvents ToolStrip1 As ToolStrip
+    Friend WithEvents ToolStripButton1 As ToolStripButton
+    Friend WithEvents ToolStripButton2 As ToolStripButton
+    Friend WithEvents ToolStripButton3 As ToolStripButton
+    Friend WithEvents ToolStripButton4 As ToolStripButton
+    Friend WithEvents TextBox10 As TextBox
+    Friend WithEvents CBtipoLin As ComboBox
+    Friend WithEvents Panel4 As Panel
+    Friend WithEvents txtErr As TextBox
+    Friend WithEvents Label23 As Label
+    Friend WithEvents txtZs As TextBox
+    Friend WithEvents Label24 As Label
+    Friend WithEvents txtYs As TextBox
+    Friend WithEvents Label27 As Label
+    Friend WithEvents txtXs As TextBox
+    Friend WithEvents Label28 As Label
+    Friend WithEvents PicCurva As PictureBox
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents BtnColore As Button
+    Friend WithEvents Label18 As Label
+    Friend WithEvents TxtSpessore As TextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents PictureBox5 As PictureBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents PictureBox3 As PictureBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents Button2 As Button
+    Friend WithEvents Button1 As Button
+    Friend WithEvents Label3 As Label
+    Friend WithEvents TxtS1 As TextBox
+    Friend WithEvents Label7 As Label
+End Class

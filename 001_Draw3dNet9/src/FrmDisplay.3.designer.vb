@@ -1,0 +1,52 @@
+Partial Class FrmDisplay
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton3 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Button11 As System.Windows.Forms.Button
+    Friend WithEvents Button12 As System.Windows.Forms.Button
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Button17 As System.Windows.Forms.Button
+    Friend WithEvents Display_Impostazioni As System.Windows.Forms.TabPage
+    Friend WithEvents ChkBarraVert As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkBarraOriz As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents ChkBarraFile As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkBarraObjDraw As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkBarraVista As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkBarraVisualizza As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkBarraCoordinate As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents ChkBarraElencoComandi As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkBarraEdita As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkBarraComandiDraw As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents ChkGrid As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkAssi As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOrtho As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkSnap As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents NUpDown1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents ChkLuce As System.Windows.Forms.CheckBox
+    Friend WithEvents TxtLuceZ As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents TxtLuceY As System.Windows.Forms.TextBox
+    Friend WithEvents TxtLuceX As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents ChkBarraProprietà As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox15 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Button13 As System.Windows.Forms.Button
+    Friend WithEvents txtDirLav As System.Windows.Forms.TextBox
+End Class

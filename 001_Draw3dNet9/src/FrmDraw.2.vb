@@ -1,0 +1,4 @@
+Partial Public Class FrmDraw
+    Inherits Form
+
+End Class

@@ -1,0 +1,53 @@
+Partial Class FrmOggettoComposto
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents TxtZ As TextBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents TxtY As TextBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents TxtX As TextBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents TSfigli As ToolStrip
+    Friend WithEvents TSaddOggettoFiglio As ToolStripButton
+    Friend WithEvents TSdelOggettoFiglio As ToolStripButton
+    Friend WithEvents Label11 As Label
+    Friend WithEvents TxtDescr As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents ColIDFigli As ColumnHeader
+    Friend WithEvents PicOggetto As PictureBox
+    Friend WithEvents BtnAnnulla As Button
+    Friend WithEvents BtnRegistra As Button
+    Friend WithEvents Panel7 As Panel
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents PictureBox3 As PictureBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents TxtGamma As TextBox
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents TxtBeta As TextBox
+    Friend WithEvents Label18 As Label
+    Friend WithEvents TxtAlfa As TextBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Panel4 As Panel
+    Friend WithEvents CmbTipiBase As ComboBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents ListViewFigli As ListView
+    Friend WithEvents Nfaccia As ColumnHeader
+    Friend WithEvents ColTipoFigli As ColumnHeader
+    Friend WithEvents ColInfoFigli As ColumnHeader
+    Friend WithEvents ListViewTipiBase As ListView
+    Friend WithEvents ColIDTipiBase As ColumnHeader
+    Friend WithEvents ColInfoTipiBase As ColumnHeader
+    Friend WithEvents TSmodOggettoFiglio As ToolStripButton
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents BtnSel As Button
+    Friend WithEvents Button1 As Button
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents ToolStripLabel1 As ToolStripLabel
+    Friend WithEvents TSVisFigli As ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents Panel5 As Panel
+End Class
