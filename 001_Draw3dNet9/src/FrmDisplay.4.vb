@@ -140,7 +140,7 @@ Partial Public Class FrmDisplay
                 TORSALIN.ModD3d25.DisegnaScriviVertici(verticil, DCdisplay)
 
                 verticil = New List(Of Point3D)
-                For Each pv In cubo.Vertici
+                For Each pv As Point3D In cubo.Vertici
                     verticil.Add(pv)
                 Next
                 TORSALIN.ModD3d25.DisegnaScriviVertici(verticil, DCdisplay)

@@ -235,6 +235,21 @@ Partial Public Class FrmDraw
         Dim Ptposizione As Point = SplitContainer1.Panel1.PointToClient(ptTopLeft)
 
         BeginInvoke(Sub()
+                        ' le frecce scelgono quale punto dell'elenco mostra il nodo
+                        Dim indice As Integer
+                        Dim elenco As IList = ElencoPuntiNodo(OggettoSelCorrente(), nodo, indice)
+                        If elenco Is Nothing OrElse elenco.Count = 0 Then Return
+                        NascondiEditorNodo()
+                        CaricamentoEditor = True
+                        NumericUpDownEditNodo.Minimum = 1
+                        NumericUpDownEditNodo.Maximum = elenco.Count
+                        NumericUpDownEditNodo.Value = Math.Min(indice + 1, elenco.Count)
+                        CaricamentoEditor = False
+                        NumericUpDownEditNodo.Tag = nodo
+                        NumericUpDownEditNodo.Location = New Point(Math.Max(Ptposizione.X, Math.Min(Ptposizione.X + boundsFinale.Width + 4, TreeViewProprieta.Width - NumericUpDownEditNodo.Width - 4)), Ptposizione.Y)
+                        NumericUpDownEditNodo.Visible = True
+                        NumericUpDownEditNodo.BringToFront()
+                        NumericUpDownEditNodo.Focus()
                     End Sub)
     End Sub
 
@@ -251,6 +266,15 @@ Partial Public Class FrmDraw
 
         ' BeginInvoke runs the delegate after the current click event has finished.
         BeginInvoke(Sub()
+                        NascondiEditorNodo()
+                        TextBoxEditNodo.Location = ptDown
+                        TextBoxEditNodo.Width = newX
+                        TextBoxEditNodo.Text = valore
+                        TextBoxEditNodo.Tag = nodo
+                        TextBoxEditNodo.Visible = True
+                        TextBoxEditNodo.BringToFront()
+                        TextBoxEditNodo.Focus()
+                        TextBoxEditNodo.SelectAll()
                     End Sub)
     End Sub
 
@@ -261,6 +285,19 @@ Partial Public Class FrmDraw
         Dim newX As Integer = TreeViewProprieta.Width - ptDown.X - 10
 
         BeginInvoke(Sub()
+                        NascondiEditorNodo()
+                        CaricamentoEditor = True
+                        ComboBoxEditNodo.Items.Clear()
+                        ComboBoxEditNodo.Items.AddRange(opzioni)
+                        ComboBoxEditNodo.SelectedIndex = Array.IndexOf(opzioni, valore)
+                        CaricamentoEditor = False
+                        ComboBoxEditNodo.Location = ptDown
+                        ComboBoxEditNodo.Width = newX
+                        ComboBoxEditNodo.Tag = nodo
+                        ComboBoxEditNodo.Visible = True
+                        ComboBoxEditNodo.BringToFront()
+                        ComboBoxEditNodo.Focus()
+                        ComboBoxEditNodo.DroppedDown = True
                     End Sub)
 
     End Sub
@@ -273,6 +310,19 @@ Partial Public Class FrmDraw
         Dim ptDown As Drawing.Point = SplitContainer1.Panel1.PointToClient(ptTopLeft)
 
         BeginInvoke(Sub()
+                        NascondiEditorNodo()
+                        CaricaColoriListViewEditNodo(valoreAttuale)
+                        ColumnHeader1.Text = nomeProprieta
+                        ListViewEditNodo.Width = Math.Max(TreeViewProprieta.Width - ptDown.X - 10, 100)
+                        ColumnHeader1.Width = ListViewEditNodo.ClientSize.Width - SystemInformation.VerticalScrollBarWidth
+                        ' righe da 20 pixel (SmallImageList 1x20), al più 10 visibili
+                        ListViewEditNodo.Height = Math.Min(ListViewEditNodo.Items.Count, 10) * 20 + 4
+                        ' se non sta sotto il nodo la lista sale fin dove serve
+                        ListViewEditNodo.Location = New Point(ptDown.X, Math.Max(0, Math.Min(ptDown.Y, SplitContainer1.Panel1.ClientSize.Height - ListViewEditNodo.Height)))
+                        ListViewEditNodo.Tag = nodo
+                        ListViewEditNodo.Visible = True
+                        ListViewEditNodo.BringToFront()
+                        ListViewEditNodo.Focus()
                     End Sub)
     End Sub
 
@@ -283,6 +333,22 @@ Partial Public Class FrmDraw
         Dim newX As Integer = TreeViewProprieta.Width - ptDown.X - 5
 
         BeginInvoke(Sub()
+                        NascondiEditorNodo()
+                        '"File;ScalaX;ScalaY;Angolo;Layout"
+                        Dim campi() As String = valore.Split(";"c)
+                        TxtFileImmagine.Text = If(campi.Length > 0, campi(0).Trim, "")
+                        TxtScalaXImg.Text = If(campi.Length > 1, campi(1).Trim, Format(1, "0.00"))
+                        TxtScalaYImg.Text = If(campi.Length > 2, campi(2).Trim, Format(1, "0.00"))
+                        TxtAlfaImg.Text = If(campi.Length > 3, campi(3).Trim, Format(0, "0.00"))
+                        CmbImageLayout.Text = If(campi.Length > 4, campi(4).Trim, DCglobale.ImageLayout)
+                        ' non più stretto delle caselle che contiene; sale se non sta sotto il nodo
+                        PanelImmagine.Width = Math.Max(newX, TxtFileImmagine.Right + 4)
+                        PanelImmagine.Location = New Point(Math.Max(0, Math.Min(ptDown.X, SplitContainer1.Panel1.ClientSize.Width - PanelImmagine.Width)),
+                                                           Math.Max(0, Math.Min(ptDown.Y, SplitContainer1.Panel1.ClientSize.Height - PanelImmagine.Height)))
+                        PanelImmagine.Tag = nodo
+                        PanelImmagine.Visible = True
+                        PanelImmagine.BringToFront()
+                        TxtScalaXImg.Focus()
                     End Sub)
     End Sub
 

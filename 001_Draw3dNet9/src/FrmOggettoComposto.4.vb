@@ -367,7 +367,7 @@ Partial Public Class FrmOggettoComposto
         ' -------------------------------------------------------
         '  Analizza tutte le proprietà
         ' -------------------------------------------------------
-        For Each pv In listaProp
+        For Each pv As PropVisFiglio In listaProp
 
             ' --- BORDO ---
             If pv.UsaBordo Then

@@ -51,7 +51,7 @@ Partial Module ModDraw3D
 			Strsql = $"SELECT * FROM mz_LastVersion WHERE CodSoftware='{ProgCorr}'"
 
 			' URL senza query string
-			Dim baseUrl = "https://www.updates.example/DRAMEREL_Download/DOWNLOAD_ID/update.php"
+			Dim baseUrl = My.Settings.URL_Aggiornamenti
 
 			' Passa l'intera SQL come singolo parametro
 			Dim requestUrl = baseUrl & "?strQuery=" & Uri.EscapeDataString(Strsql)

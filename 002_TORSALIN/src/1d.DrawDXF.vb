@@ -117,8 +117,8 @@ Public Class Immagine
     Implements IOggettoDraw
 
     Public Property ID As Integer Implements IOggettoDraw.ID
-    Public Property IdOggettoPadre As Integer = -1
-    Public Property ZOrder As Integer = 0
+    Public Property IdOggettoPadre As Integer = -1 Implements IOggettoDraw.IdOggettoPadre
+    Public Property ZOrder As Integer = 0 Implements IOggettoDraw.ZOrder
 
     Public Property NomeFile As String = ""                ' path relativo/assoluto
     Public Property Posizione As New Point3D(0, 0, 0)
@@ -133,7 +133,7 @@ Public Class Immagine
     Public Property ScalaY As Single = 1.0F
     Public Property AngTrama As Single = 0     ' rotazione della trama immagine (°)
     Public Property Layout As String = ModD3d25.DCglobale.ImageLayout
-    Public Property Hide As Boolean = False
+    Public Property Hide As Boolean = False Implements IOggettoDraw.Hide
     Public Property ColoreRifObj As Color = Color.Transparent Implements IOggettoDraw.ColoreRifObj
 
     Public Function GetBox3D() As Box3D Implements IOggettoDraw.GetBox3D
@@ -264,8 +264,8 @@ Public Class Linea
     Implements IOggettoDraw
 
     Public Property ID As Integer Implements IOggettoDraw.ID
-    Public Property IdOggettoPadre As Integer = -1
-    Public Property ZOrder As Integer = 0
+    Public Property IdOggettoPadre As Integer = -1 Implements IOggettoDraw.IdOggettoPadre
+    Public Property ZOrder As Integer = 0 Implements IOggettoDraw.ZOrder
 
     ''' <summary>
     ''' Punti della linea
@@ -276,6 +276,15 @@ Public Class Linea
     ''' Proprietà di visualizzazione
     ''' </summary>
     Public Property ColoreRifObj As Color = ModD3d25.DCglobale.ColoreLinee Implements IOggettoDraw.ColoreRifObj
+    ''' <summary>Colore della linea: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property Colore As Color
+        Get
+            Return ColoreRifObj
+        End Get
+        Set(value As Color)
+            ColoreRifObj = value
+        End Set
+    End Property
     Public Property Spessore As Single = ModD3d25.DCglobale.SpessoreLinee
     ''' <summary>
     ''' Tipo di linea tratteggiata
@@ -284,7 +293,7 @@ Public Class Linea
     ''' <summary>
     ''' Determina se disegnare normalmente ( = False) o in modalita "Hide/Attenuata" ( = True ).
     ''' </summary>
-    Public Property Hide As Boolean = False
+    Public Property Hide As Boolean = False Implements IOggettoDraw.Hide
 
     ' --- BBox 3D: bbox dei 2 punti + inflate ---
     Public Function GetBox3D() As Box3D Implements IOggettoDraw.GetBox3D

@@ -17,13 +17,22 @@ Public Class Arco
     Public Property Centro As Point3D = New Point3D(0, 0, 0)
     Public Property PuntoInizio As Point3D = New Point3D(0, 0, 0)
     Public Property PuntoFine As Point3D = New Point3D(0, 0, 0)
-    Public Property TipoLinea As String = DCglobale.TipoLineaArchi Implements IOggettoDraw.TipoLinea
-    Public Property ColoreLinea As Color = DCglobale.ColoreLineaArchi Implements IOggettoDraw.ColoreLinea
-    Public Property SpessoreLinea As Single = DCglobale.SpessoreLineaArchi Implements IOggettoDraw.SpessoreLinea
+    Public Property TipoLinea As String = DCglobale.TipoLineaArchi
+    Public Property ColoreLinea As Color = DCglobale.ColoreLineaArchi
+    Public Property SpessoreLinea As Single = DCglobale.SpessoreLineaArchi
     Public Property Campitura As String = DCglobale.CampituraOggetti  'Campitura dell'arco
     Public Property ColoreRifObj As Color = DCglobale.ColoreFacceSuperiori Implements IOggettoDraw.ColoreRifObj ' colore riempimento dell'arco
-    Public Property Immagine As String = DCglobale.ImmagineOggetti Implements IOggettoDraw.Immagine ' immagine di riempimento dell'arco
-    Public Property Hide As Boolean = False ' Indica se l'oggetto è nascosto
+    ''' <summary>Colore di riempimento dell'arco: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property ColoreRiempimento As Color
+        Get
+            Return ColoreRifObj
+        End Get
+        Set(value As Color)
+            ColoreRifObj = value
+        End Set
+    End Property
+    Public Property Immagine As String = DCglobale.ImmagineOggetti ' immagine di riempimento dell'arco
+    Public Property Hide As Boolean = False Implements IOggettoDraw.Hide ' Indica se l'oggetto è nascosto
     Public Function GetBox3D() As Box3D Implements IOggettoDraw.GetBox3D
         ' Using the larger radius on every axis gives a cube that holds the arc in whatever plane
         ' it lies. It is not a tight box.
@@ -108,7 +117,7 @@ Public Class Arco
     ''' Returns n + 1 points from start to end, and n of 1 or less means NParc. Returns an empty
     ''' array when an endpoint coincides with the center.
     ''' </summary>
-    Public Function Perimetro3D(Optional n As Integer = -1) As Point3D() Implements IOggettoDraw.Perimetro3D
+    Public Function Perimetro3D(Optional n As Integer = -1) As Point3D()
         If n <= 1 Then n = NParc
         ' Base del piano dell’arco e angoli polari dei due estremi
         Dim u0 As New Vector3D(0, 0, 0)
@@ -135,7 +144,7 @@ Public Class Arco
     ''' <summary>
     ''' Projection always uses the global draw context.
     ''' </summary>
-    Public Function Perimetro2D(Optional n As Integer = -1) As PointF() Implements IOggettoDraw.Perimetro2D
+    Public Function Perimetro2D(Optional n As Integer = -1) As PointF()
         If n <= 1 Then n = NParc
         Dim P3d As Point3D() = Perimetro3D(n)
         If P3d Is Nothing OrElse P3d.Length = 0 Then Return Array.Empty(Of PointF)()
@@ -146,10 +155,10 @@ Public Class Arco
         Next
         Return Out
     End Function
-    Public Function Centro2D() As PointF Implements IOggettoDraw.Centro2D
+    Public Function Centro2D() As PointF
         Return Proietta(Ruota3Dglobale(Centro, DCglobale), DCglobale)
     End Function
-    Public Function MouseDentroOVicino(px As Single, py As Single) As Boolean Implements IOggettoDraw.MouseDentroOVicino
+    Public Function MouseDentroOVicino(px As Single, py As Single) As Boolean
         Dim P2d() As PointF = Perimetro2D(NParc)
         ' Fewer than two points leaves no segment to test, which covers the degenerate arc.
         If P2d Is Nothing OrElse P2d.Length < 2 Then Return False
@@ -178,8 +187,7 @@ Public Class Arco
     ''' </summary>
     Public Function SnapPreferitoNelSettore(px As Single, py As Single,
                                         allowed As HashSet(Of TipoOsnap)) _
-                                        As (P As Point3D, Tipo As TipoOsnap, Trovato As Boolean) _
-                                        Implements IOggettoDraw.SnapPreferitoNelSettore
+                                        As (P As Point3D, Tipo As TipoOsnap, Trovato As Boolean)
 
         Dim pMouse As New PointF(px, py)
 

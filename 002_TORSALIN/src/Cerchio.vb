@@ -19,13 +19,22 @@ Public Class Cerchio
     Public Property Alfa As Single = 0                'Rotazione Intorno all'asse X del sistema shape (x rimane x)
     Public Property Beta As Single = 0                'Rotazione Intorno all'asse Y del sistema shape (y rimane y)
     Public Property Gamma As Single = 0
-    Public Property TipoLinea As String = DCglobale.TipoLineaCerchi Implements IOggettoDraw.TipoLinea
-    Public Property ColoreLinea As Color = DCglobale.ColoreLineaCerchi Implements IOggettoDraw.ColoreLinea
-    Public Property SpessoreLinea As Single = DCglobale.SpessoreLineaCerchi Implements IOggettoDraw.SpessoreLinea
+    Public Property TipoLinea As String = DCglobale.TipoLineaCerchi
+    Public Property ColoreLinea As Color = DCglobale.ColoreLineaCerchi
+    Public Property SpessoreLinea As Single = DCglobale.SpessoreLineaCerchi
     Public Property Campitura As String = DCglobale.CampituraOggetti  'Campitura del cerchio
     Public Property ColoreRifObj As Color = DCglobale.ColoreFacceSuperiori Implements IOggettoDraw.ColoreRifObj ' colore riempimento del cerchio
-    Public Property Immagine As String = DCglobale.ImmagineOggetti Implements IOggettoDraw.Immagine ' immagine di riempimento del cerchio
-    Public Property Hide As Boolean = False ' Indica se l'oggetto è nascosto
+    ''' <summary>Colore di riempimento del cerchio: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property ColoreRiempimento As Color
+        Get
+            Return ColoreRifObj
+        End Get
+        Set(value As Color)
+            ColoreRifObj = value
+        End Set
+    End Property
+    Public Property Immagine As String = DCglobale.ImmagineOggetti ' immagine di riempimento del cerchio
+    Public Property Hide As Boolean = False Implements IOggettoDraw.Hide ' Indica se l'oggetto è nascosto
     Public Function GetBox3D() As Box3D Implements IOggettoDraw.GetBox3D
         ' Abs keeps the box valid for a negative Raggio. The cube of side 2R holds the circle in
         ' any orientation.
@@ -36,7 +45,7 @@ Public Class Cerchio
     Public Function NPcirc() As Integer
         Return NSuddivisioni(DCglobale, Raggio)
     End Function
-    Public Function Perimetro3D(Optional n As Integer = -1) As Point3D() Implements IOggettoDraw.Perimetro3D
+    Public Function Perimetro3D(Optional n As Integer = -1) As Point3D()
         ' Unlike Arco, only n of 0 or less falls back to NPcirc, so n = 1 yields two copies of one
         ' point.
         If n <= 0 Then n = NPcirc()
@@ -59,7 +68,7 @@ Public Class Cerchio
         Next
         Return pts
     End Function
-    Public Function Perimetro2D(Optional n As Integer = -1, Optional DC As DrawContext = Nothing) As PointF() Implements IOggettoDraw.Perimetro2D
+    Public Function Perimetro2D(Optional n As Integer = -1, Optional DC As DrawContext = Nothing) As PointF()
         If n <= 0 Then n = NPcirc()
         ' Nothing falls back to the global draw context.
         Dim C As DrawContext = If(DC, DCglobale)
@@ -72,11 +81,11 @@ Public Class Cerchio
         Next
         Return Out
     End Function
-    Public Function Centro2D(Optional DC As DrawContext = Nothing) As PointF Implements IOggettoDraw.Centro2D
+    Public Function Centro2D(Optional DC As DrawContext = Nothing) As PointF
         Dim C As DrawContext = If(DC, DCglobale)
         Return Proietta(Ruota3Dglobale(Centro, C), C)
     End Function
-    Public Function MouseDentroOVicino(px As Single, py As Single) As Boolean Implements IOggettoDraw.MouseDentroOVicino
+    Public Function MouseDentroOVicino(px As Single, py As Single) As Boolean
         ' Poligono 2D approssimato del cerchio
         Dim P2d() As PointF = Perimetro2D(NPcirc, Nothing)
         ' Fewer than three points cannot enclose an area.

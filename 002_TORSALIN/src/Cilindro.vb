@@ -20,13 +20,22 @@ Public Class Cilindro
     ''' </summary>
     Public Property ColoreBaseInferiore As Color = DCglobale.ColoreFacceInferiori
     Public Property ColoreBaseSuperiore As Color = DCglobale.ColoreFacceSuperiori
-    Public Property ColoreRifObj As Color = DCglobale.ColoreFacceLaterali
+    Public Property ColoreRifObj As Color = DCglobale.ColoreFacceLaterali Implements IOggettoDraw.ColoreRifObj
+    ''' <summary>Colore delle facce laterali: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property ColoreLati As Color
+        Get
+            Return ColoreRifObj
+        End Get
+        Set(value As Color)
+            ColoreRifObj = value
+        End Set
+    End Property
     'Aggiunti da oggetti 2D
-    Public Property Campitura As String = DCglobale.CampituraOggetti Implements IOggettoDraw.Campitura
-    Public Property Immagine As String = DCglobale.ImmagineOggetti Implements IOggettoDraw.Immagine
+    Public Property Campitura As String = DCglobale.CampituraOggetti
+    Public Property Immagine As String = DCglobale.ImmagineOggetti
     Public Property MostraFacceNascoste As Boolean = DCglobale.FacceNonVisibili
     Public Property DisegnaLineeCostruzione As Boolean = DCglobale.disLineeCostrOggetti
-    Public Property Hide As Boolean = False
+    Public Property Hide As Boolean = False Implements IOggettoDraw.Hide
     ''' <summary>
     ''' Cilindro passes the diameter to NSuddivisioni, while Cono passes only its radius.
     ''' </summary>

@@ -20,13 +20,22 @@ Public Class Cono
     ''' alter existing cones.
     ''' </summary>
     Public Property ColoreBase As Color = DCglobale.ColoreFacceInferiori
-    Public Property ColoreRifObj As Color = DCglobale.ColoreFacceLaterali
+    Public Property ColoreRifObj As Color = DCglobale.ColoreFacceLaterali Implements IOggettoDraw.ColoreRifObj
+    ''' <summary>Colore della superficie laterale: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property ColoreLaterale As Color
+        Get
+            Return ColoreRifObj
+        End Get
+        Set(value As Color)
+            ColoreRifObj = value
+        End Set
+    End Property
     'Aggiunti da oggetti 2D
-    Public Property Campitura As String = DCglobale.CampituraOggetti Implements IOggettoDraw.Campitura
-    Public Property Immagine As String = DCglobale.ImmagineOggetti Implements IOggettoDraw.Immagine
+    Public Property Campitura As String = DCglobale.CampituraOggetti
+    Public Property Immagine As String = DCglobale.ImmagineOggetti
     Public Property MostraFacceNascoste As Boolean = DCglobale.FacceNonVisibili
     Public Property DisegnaLineeCostruzione As Boolean = DCglobale.disLineeCostrOggetti
-    Public Property Hide As Boolean = False
+    Public Property Hide As Boolean = False Implements IOggettoDraw.Hide
     ''' <summary>
     ''' Cono passes the radius to NSuddivisioni, whereas Cilindro passes twice its radius.
     ''' </summary>

@@ -48,6 +48,15 @@ Public Class Cubo
             _ColoreLati = value
         End Set
     End Property
+    ''' <summary>Colore delle facce laterali: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property ColoreLati As Drawing.Color
+        Get
+            Return _ColoreLati
+        End Get
+        Set(value As Drawing.Color)
+            _ColoreLati = value
+        End Set
+    End Property
     Public Property Campitura As String = DCglobale.CampituraOggetti
     Public Property Immagine As String = DCglobale.ImmagineOggetti
     Public Property MostraFacceNascoste As Boolean = DCglobale.FacceNonVisibili

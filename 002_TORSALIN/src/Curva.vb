@@ -32,6 +32,15 @@ Public Class Curva
             _ColoreLinea = value
         End Set
     End Property
+    ''' <summary>Colore del tratto: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property ColoreLinea As Drawing.Color
+        Get
+            Return _ColoreLinea
+        End Get
+        Set(value As Drawing.Color)
+            _ColoreLinea = value
+        End Set
+    End Property
 
     ''' <summary>Spessore della linea da disegnare.</summary>
     Public Property SpessoreLinea As Single = DCglobale.SpessoreLineaCurve

@@ -103,7 +103,7 @@ Partial Public Module ModD3d25
             ' Controllo se il formato è "255,0,0"
             If s.Contains(","c) Then
                 Dim rgb As String = s ' Es: "255,0,0"
-                Dim parts() As String = rgb.Split(","c, StringSplitOptions.None)
+                Dim parts() As String = rgb.Split({","c}, StringSplitOptions.None)
                 ' At least three parts are needed and extra parts are ignored. Non-numeric parts
                 ' or values outside 0-255 throw, and the Catch turns that into Black.
                 result = Color.FromArgb(CInt(parts(0)), CInt(parts(1)), CInt(parts(2)))

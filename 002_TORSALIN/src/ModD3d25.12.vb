@@ -216,7 +216,7 @@ Partial Public Module ModD3d25
         ws.Columns.AutoFit()
         foglioIndex += 1
 
-        Marshal.ReleaseComObject(ws)
+        On Error Resume Next : Marshal.ReleaseComObject(ws)
     End Sub
 
     Private Function RendiNomeFoglioValido(ByVal nome As String) As String

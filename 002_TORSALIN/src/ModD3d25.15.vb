@@ -316,7 +316,7 @@ Partial Public Module ModD3d25
                     vertUnivoci.Add(New Point3D(p.X, p.Y, p.Z))
                     dictVert(k) = idx
                 End If
-                Return idx
+                Return idx + 1 ' indici di faccia a base 1, come li legge Poliedro
             End Function
 
         For Each face In facceDaConvertire

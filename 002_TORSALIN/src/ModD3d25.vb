@@ -50,7 +50,6 @@ Partial Public Module ModD3d25
             .zGrid = 0}
 
     Public Const EPS As Single = 0.00001F
-    Public Const K_WORLD_PER_POINT As Single = 0.005F
     Private Const ROT_SENS_XY As Single = 0.35F
     Private Const ROT_SENS_Z As Single = 1.0F
     Private Const MIN_RADIUS2 As Single = 9.0F

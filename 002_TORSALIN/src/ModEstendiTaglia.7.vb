@@ -88,7 +88,7 @@ Partial Public Module ModEstendiTaglia
 
             ' segmenti intersezione relativi a questa faccia (possono essere anche 1..N)
             Dim segsFaccia As List(Of SegmentoIntersezione) =
-        listaSegmenti.Where(Function(s) s IsNot Nothing AndAlso (s.AppartieneAFaccia(fc) Or s.StessoPianoFaccia(fc))).ToList()
+        listaSegmenti.Where(Function(s) (s.AppartieneAFaccia(fc) Or s.StessoPianoFaccia(fc))).ToList()
             ' Ramo speciale: intersezione "puntuale"/ingenerate su questa faccia.
             ' Portiamo comunque la doppia lama: NON generiamo la faccia intera.
             ' Le piccole appendici verranno poi tagliate dalla EstendiSuperficiSuDueLame.
@@ -306,8 +306,8 @@ Partial Public Module ModEstendiTaglia
         ' Oggetti toccati dal cluster: per ogni loro faccia ricostruisci il loop di intersezione
         ' e aggiungilo come superficie con lo stile della prima faccia del cluster.
         Dim oggettiToccati As List(Of IOggettoDraw) = SegmentiIntersezione.
-            Where(Function(s) s IsNot Nothing AndAlso (s.OggettoA Is Cluster OrElse s.OggettoB Is Cluster)).
-            Select(Function(s) If(s.OggettoA Is Cluster, s.OggettoB, s.OggettoA)).
+            Where(Function(s) (s.ObjA Is Cluster OrElse s.ObjB Is Cluster)).
+            Select(Function(s) If(s.ObjA Is Cluster, s.ObjB, s.ObjA)).
             Where(Function(o) o IsNot Nothing AndAlso o IsNot Cluster).
             Distinct().
             ToList()
@@ -320,7 +320,7 @@ Partial Public Module ModEstendiTaglia
                 If fT Is Nothing OrElse fT.Punti3D Is Nothing OrElse fT.Punti3D.Length < 3 Then Continue For
 
                 Dim segsTarget As List(Of SegmentoIntersezione) =
-        SegmentiIntersezione.Where(Function(s) s IsNot Nothing AndAlso (s.OggettoA Is tgt OrElse s.OggettoB Is tgt) AndAlso s.AppartieneAFaccia(fT)).ToList()
+        SegmentiIntersezione.Where(Function(s) (s.ObjA Is tgt OrElse s.ObjB Is tgt) AndAlso s.AppartieneAFaccia(fT)).ToList()
                 ' At least 3 segments are needed to close a loop on a target face.
                 If segsTarget.Count < 3 Then Continue For
 

@@ -11,11 +11,13 @@ Partial Public Module ModEstendiTaglia
     ''' moving end, target}. ApplicaEstendiDaPreview reads pts(1) as the end to move and the last
     ''' point as its new position.
     ''' </summary>
+#If False Then ' copia ridotta: si compila quella completa in ModEstendiTaglia.11.vb
     Public Class ObjPreviewInfo
         Public Cluster As Object
         Public IsTaglio As Boolean
         Public Tratti1D As List(Of List(Of Point3D))     'interseco solo obj lineari!
     End Class
+#End If
 
     ''' <summary>
     ''' The preview routines fill this list, and ApplicaEstendiDaPreview uses it and then clears it.

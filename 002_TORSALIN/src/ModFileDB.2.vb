@@ -861,7 +861,7 @@ Partial Public Module ModFileDB
                             ' {0,1,2}. An empty string or a trailing comma yields an empty piece,
                             ' CInt throws on it, and the whole face is skipped. The values are not
                             ' checked against the polyhedron's vertex count here.
-                            facce = CStr(Lettore("Vertici")).Split(","c, StringSplitOptions.None).Select(Function(s) CInt(s.Trim())).ToArray()
+                            facce = CStr(Lettore("Vertici")).Split({","c}, StringSplitOptions.None).Select(Function(s) CInt(s.Trim())).ToArray()
                             PolF.Facce.Add(facce)
                         End If
                     Catch ex As Exception

@@ -60,7 +60,7 @@ Partial Public Module ModFileDB
             Using c As New SQLiteCommand("", cnn)
                 ' Only the store changes here. The Hide values of the objects held in memory are
                 ' not touched.
-                For Each sql In sqlCommands
+                For Each sql As String In sqlCommands
                     c.CommandText = sql
                     c.ExecuteNonQuery()
                 Next

@@ -1073,7 +1073,7 @@ Public Module ModUndoRedo
     Private Function Esc(s As String) As String
         If String.IsNullOrEmpty(s) Then Return ""
         ' Base64 per neutralizzare pipe/CR/LF e caratteri “wildcards”
-        Return Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(s))
+        Return Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(s))
     End Function
 
 #End Region
@@ -1115,7 +1115,7 @@ Public Module ModUndoRedo
         If String.IsNullOrEmpty(s) Then Return ""
         Try
             Dim b = Convert.FromBase64String(s)
-            Return Text.Encoding.UTF8.GetString(b)
+            Return System.Text.Encoding.UTF8.GetString(b)
         Catch
             Return ""
         End Try

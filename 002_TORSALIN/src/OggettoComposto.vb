@@ -52,7 +52,7 @@ Public Class OggettoComposto
         End Set
     End Property
 
-    Public Property Descrizione As String Implements IOggettoDraw.Descrizione
+    Public Property Descrizione As String
         Get
             Return _Descrizione
         End Get
@@ -61,7 +61,7 @@ Public Class OggettoComposto
         End Set
     End Property
 
-    Public Property Centro As Point3D Implements IOggettoDraw.Centro
+    Public Property Centro As Point3D
         Get
             Return _Centro
         End Get
@@ -70,7 +70,7 @@ Public Class OggettoComposto
         End Set
     End Property
 
-    Public Property Alfa As Single Implements IOggettoDraw.Alfa
+    Public Property Alfa As Single
         Get
             Return _Alfa
         End Get
@@ -79,7 +79,7 @@ Public Class OggettoComposto
         End Set
     End Property
 
-    Public Property Beta As Single Implements IOggettoDraw.Beta
+    Public Property Beta As Single
         Get
             Return _Beta
         End Get
@@ -88,7 +88,7 @@ Public Class OggettoComposto
         End Set
     End Property
 
-    Public Property Gamma As Single Implements IOggettoDraw.Gamma
+    Public Property Gamma As Single
         Get
             Return _Gamma
         End Get

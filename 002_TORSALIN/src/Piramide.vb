@@ -23,10 +23,19 @@ Public Class Piramide
             _ColoreLati = value
         End Set
     End Property
+    ''' <summary>Colore delle facce laterali: è lo stesso valore di ColoreRifObj.</summary>
+    Property ColoreLati As Color
+        Get
+            Return _ColoreLati
+        End Get
+        Set(value As Color)
+            _ColoreLati = value
+        End Set
+    End Property
     Property Campitura As String = DCglobale.CampituraOggetti
     Property Immagine As String = DCglobale.ImmagineOggetti
     Property MostraFacceNascoste As Boolean = DCglobale.FacceNonVisibili
-    Property Hide As Boolean = False
+    Property Hide As Boolean = False Implements IOggettoDraw.Hide
 
     Public Function GetBox3D() As Box3D Implements IOggettoDraw.GetBox3D
         Dim vertici As List(Of Point3D) = CalcolaVertici()

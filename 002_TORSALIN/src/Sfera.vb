@@ -74,8 +74,17 @@ Public Class Sfera
             _Colore = value
         End Set
     End Property
+    ''' <summary>Colore della sfera: è lo stesso valore di ColoreRifObj.</summary>
+    Public Property Colore As Color
+        Get
+            Return _Colore
+        End Get
+        Set(value As Color)
+            _Colore = value
+        End Set
+    End Property
 
-    Public Property Campitura As String Implements IOggettoDraw.Campitura
+    Public Property Campitura As String
         Get
             Return _Campitura
         End Get
@@ -84,7 +93,7 @@ Public Class Sfera
         End Set
     End Property
 
-    Public Property Immagine As String Implements IOggettoDraw.Immagine
+    Public Property Immagine As String
         Get
             Return _Immagine
         End Get
@@ -93,7 +102,7 @@ Public Class Sfera
         End Set
     End Property
 
-    Public Property MostraFacceNascoste As Boolean Implements IOggettoDraw.MostraFacceNascoste
+    Public Property MostraFacceNascoste As Boolean
         Get
             Return _MostraFacceNascoste
         End Get
@@ -102,7 +111,7 @@ Public Class Sfera
         End Set
     End Property
 
-    Public Property DisegnaLineeCostruzione As Boolean Implements IOggettoDraw.DisegnaLineeCostruzione
+    Public Property DisegnaLineeCostruzione As Boolean
         Get
             Return _DisegnaLineeCostruzione
         End Get
