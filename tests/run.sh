@@ -7,6 +7,8 @@ dotnet build tests/Draw3dTests/Draw3dTests.vbproj -c Release -nologo -v q
 out=tests/Draw3dTests/bin/Release/net48
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 rm -f "$out/results.xml"
+# the program keeps its settings and documents under HOME: give the run a clean one
+export HOME="$(mktemp -d)"
 set +e
 LANG=it_IT.UTF-8 MONO_IOMAP=all xvfb-run -a mono "$runner" "$out/Draw3dTests.dll" -noshadow -parallel none -xml "$out/results.xml" "$@"
 rc=$?

@@ -162,7 +162,7 @@ Public Class FrmArco
             Dim iScalaY As Single = 1
             Dim iAngoloTrama As Single = 0
             Dim iImgLayout As String = "" '"Nessuna","Ripeti","Ripeti Specchiando","Stira"
-            sParam = s.Split(";"c, StringSplitOptions.None)
+            sParam = s.Split({";"c}, StringSplitOptions.None)
 
             If sParam.Length > 0 Then TxtFileImmagine.Text = sParam(0)
             If sParam.Length > 1 Then iScalaX = sParam(1)

@@ -197,7 +197,7 @@ Public Class FrmCilindro
         PanelImmagine.Visible = False
         If IDCilindro > -1 Then
             ' Cerca il Cilindro da modificare
-            Cilindro = ModD3d25.Cilindri.FirstOrDefault(Of Cilindro)(Function(o As Cilindro) o.ID = IDCilindro)
+            Cilindro = ModD3d25.Cilindri.FirstOrDefault(Function(o As Cilindro) o.ID = IDCilindro)
 
             Me.Text &= " #" & IDCilindro.ToString
             serAnte = OggettoToString(Cilindro)

@@ -285,7 +285,7 @@ Public Class FrmSfera
             Dim Layout As String = ""
             ' Missing trailing fields keep their defaults, and a scale of zero or less is read as
             ' 1.
-            Elem = tmpImage.Split(";"c, StringSplitOptions.None)
+            Elem = tmpImage.Split({";"c}, StringSplitOptions.None)
             If Elem.Length > 0 Then TxtFileImmagine.Text = Elem(0)
             If Elem.Length > 1 Then Scala_X = CSng(Elem(1))
             If Elem.Length > 2 Then Scala_Y = CSng(Elem(2))

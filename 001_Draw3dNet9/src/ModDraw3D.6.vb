@@ -726,7 +726,7 @@ Partial Module ModDraw3D
 
             Case "Disegna OggettoComposto"
                 '############ Doppioclick ####### 
-                If OggettiSelezionati.Count = 1 AndAlso TypeOf OggettiSelezionati(0) Is ModD3d25.OggettoComposto Then
+                If OggettiSelezionati.Count = 1 AndAlso TypeOf OggettiSelezionati(0) Is OggettoComposto Then
                     MsgBox("Operazione non consentita!" & vbLf &
                                     "L'oggetto Composto non può essere costituito da un solo figlio anch'esso Oggetto Composto" & vbLf &
                                     "Se necessario, modificare la posizione del figlio.",

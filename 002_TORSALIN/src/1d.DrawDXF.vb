@@ -1,6 +1,6 @@
 Imports System.Drawing
 
-Module ImageCache
+Public Module ImageCache
     Private Class CachedImage
         Public ReadOnly Bmp As Bitmap
         Public ReadOnly PxPerMeterX As Single

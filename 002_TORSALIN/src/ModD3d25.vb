@@ -31,7 +31,7 @@ Partial Public Module ModD3d25
         "Sfere", "Cilindri", "Piramidi", "Parallelepipedi", "Coni", "Poliedri"}       'lista tipi solo oggetti base (no composti)
 
     Public ComandoDisegno As New ComaDis
-    Public ComandoDisegnoPrec As ComaDis
+    Public ComandoDisegnoPrec As New ComaDis
     Public DCglobale As New DrawContext With {.X0 = 0, .Y0 = 0, .Z0 = 0,
             .angRotX = 0, .angRotY = 0, .angRotZ = 0,
             .percZoom = 20,
@@ -110,7 +110,7 @@ Partial Public Module ModD3d25
     End Function
 
     '-------------------------------------------------------------------
-    Public Function DetAngoloRadP1P2eAsse(P1 As Point3D, P2 As Point3D, ByRef asse As String) As Double
+    Public Function DetAngoloRadP1P2eAsse(P1 As Point3D, P2 As Point3D, Optional ByRef asse As String = "") As Double
         '-------------------------------------------------------------------
         Select Case DCglobale.TipoVista
             Case "Alto", "Basso"
