@@ -4,17 +4,10 @@ Imports Draw3d_Net9
 ''' <summary>L'avvio del programma: la finestra principale si apre con le sue barre e le impostazioni salvate.</summary>
 Public Class AvvioTests
 
-    <Fact>
-    Public Sub LaFinestraPrincipaleSiApreConBarreAreaDiDisegnoERigaComandi()
-        With Global.Draw3d_Net9.My.MySettings.Default
-            .PrimoAvvio = False
-            .passoGrid = 2.5F
-            .DisCubi = False
-            .HeightBarraSup = 70
-            .URL_Aggiornamenti = "http://127.0.0.1:9/update.php"
-        End With
-
-        Dim visto As New Dictionary(Of String, Object)
+    ''' <summary>Avvia il programma come fa Main; a finestra aperta (splash chiuso) legge ciò che serve e la chiude.</summary>
+    Private Shared Function Avvia(argomenti As String(), leggi As Func(Of FrmDraw, Object)) As Object
+        ImpostazioniDiProva()
+        Dim visto As Object = Nothing
         Dim timer As New Timer With {.Interval = 500}
         AddHandler timer.Tick,
             Sub()
@@ -22,30 +15,55 @@ Public Class AvvioTests
                 If f Is Nothing OrElse Not f.Visible OrElse Application.OpenForms.Count > 1 Then Return
                 timer.Stop()
                 Try
-                visto("barre") = f.TSdraw.Items.Count > 0 AndAlso f.TSedita.Items.Count > 0 AndAlso f.TSfile.Items.Count > 0
-                visto("disegno") = f.PictureBox1.Width > 0 AndAlso f.PictureBoxOverlay.Parent Is f.PictureBox1
-                visto("comando") = f.TxtComando.Visible AndAlso f.LblComando.Text = "Comando:"
-                visto("passo") = f.TSpassoGrid.Text
-                visto("altezzaBarra") = f.FlowLayoutPanel1.Height
-                visto("cubi") = TORSALIN.ModD3d25.DCglobale.DisCubi
-                visto("titolo") = f.Text
+                    visto = leggi(f)
                 Catch ex As Exception
-                    visto("errore") = ex.ToString()
+                    visto = ex
                 End Try
                 f.Close()
             End Sub
         timer.Start()
+        Call New Global.Draw3d_Net9.My.MyApplication().Run(argomenti)
+        If TypeOf visto Is Exception Then Throw New Exception("lettura fallita", CType(visto, Exception))
+        Return visto
+    End Function
 
-        Dim app As New Global.Draw3d_Net9.My.MyApplication
-        app.Run(New String() {})
+    <Fact>
+    Public Sub LaFinestraPrincipaleSiApreConBarreAreaDiDisegnoERigaComandi()
+        With Global.Draw3d_Net9.My.MySettings.Default
+            .passoGrid = 2.5F
+            .DisCubi = False
+            .HeightBarraSup = 70
+        End With
 
-        Assert.False(visto.ContainsKey("errore"), CStr(If(visto.ContainsKey("errore"), visto("errore"), "")))
-        Assert.True(CBool(visto("barre")))
-        Assert.True(CBool(visto("disegno")))
-        Assert.True(CBool(visto("comando")))
-        Assert.Equal(Format(2.5, "0.00"), visto("passo"))
-        Assert.Equal(70, visto("altezzaBarra"))
-        Assert.False(CBool(visto("cubi")))
-        Assert.Contains("Dimostrativa", CStr(visto("titolo")))
+        Dim v = CType(Avvia(New String() {},
+            Function(f) New Object() {
+                f.TSdraw.Items.Count > 0 AndAlso f.TSedita.Items.Count > 0 AndAlso f.TSfile.Items.Count > 0,
+                f.PictureBox1.Width > 0 AndAlso f.PictureBoxOverlay.Parent Is f.PictureBox1,
+                f.TxtComando.Visible AndAlso f.LblComando.Text = "Comando:",
+                f.TSpassoGrid.Text, f.FlowLayoutPanel1.Height, TORSALIN.ModD3d25.DCglobale.DisCubi, f.Text}), Object())
+
+        Assert.True(CBool(v(0)), "barre")
+        Assert.True(CBool(v(1)), "area di disegno")
+        Assert.True(CBool(v(2)), "riga di comando")
+        Assert.Equal(Format(2.5, "0.00"), v(3))
+        Assert.Equal(70, v(4))
+        Assert.False(CBool(v(5)))
+        Assert.Contains("Dimostrativa", CStr(v(6)))
+    End Sub
+
+    <Fact>
+    Public Sub UnProgettoSullaRigaDiComandoSiApreAllAvvio()
+        Dim percorso = NuovoProgetto()
+        TORSALIN.ModD3d25.Cubi.Add(New TORSALIN.Cubo With {.Lato = 2})
+        TORSALIN.ModFileDB.DB_AggiungiOggetto(TORSALIN.ModD3d25.Cubi(0))
+        TORSALIN.ModFileDB.cnn.Close()
+        TORSALIN.ModFileDB.NomeProgetto = ""
+        TORSALIN.ModD3d25.SvuotaOggetti()
+
+        Dim v = CType(Avvia({percorso}, Function(f) New Object() {TORSALIN.ModFileDB.NomeProgetto, TORSALIN.ModD3d25.Cubi.Count, f.Text}), Object())
+
+        Assert.Equal(percorso, v(0))
+        Assert.Equal(1, v(1))
+        Assert.Contains(percorso, CStr(v(2)))
     End Sub
 End Class
