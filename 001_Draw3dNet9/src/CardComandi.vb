@@ -8,7 +8,7 @@ Imports TORSALIN
 '''   Tab 1  Punto Base TxtX1/TxtY1/TxtZ1 e Secondo Punto TxtX2/TxtY2/TxtZ2, scritti o presi col mouse
 '''          (SetPointCardCmd "1" = si attende il Punto Base, "2" = il Secondo Punto, "3" = punti completi);
 '''   Tab 2  distanza TxtDS lungo la direzione di angolo TxtAng sul piano XY (0° = asse X).
-''' ApplicaComando esegue il comando con EseguiComando, come la seconda fase da mouse.
+''' ApplicaComando esegue il comando sugli oggetti selezionati con le routine della libreria.
 ''' </summary>
 Public Class CardComandi
 
@@ -49,8 +49,8 @@ Public Class CardComandi
 
     ''' <summary>
     ''' Esegue il comando (lblCmd: Sposta/Copia/Estrudi) sugli oggetti selezionati con il vettore
-    ''' Punto Base → Secondo Punto del tab attivo: imposta ComandoDisegno.Punto1/Punto2 e passa alla
-    ''' seconda fase del comando ("Sposta2Fase"...), eseguita da EseguiComando come da mouse.
+    ''' Punto Base → Secondo Punto del tab attivo (Sposta trasla, Copia aggiunge copie traslate,
+    ''' Estrudi crea superfici/poliedri), in un rigo di Undo; poi chiude il comando.
     ''' </summary>
     Public Sub ApplicaComando()
         Dim P1 As Point3D = Nothing
@@ -77,7 +77,51 @@ Public Class CardComandi
         ComandoDisegno.Punto2 = P2
         ComandoDisegno.Descr = lblCmd.Text & "2Fase"
         clickSin = 0
-        EseguiComando(True)
+
+        Dim dx As Single = CSng(P2.X - P1.X)
+        Dim dy As Single = CSng(P2.Y - P1.Y)
+        Dim dz As Single = CSng(P2.Z - P1.Z)
+        Try
+            Cursor.Current = Cursors.WaitCursor
+            Select Case lblCmd.Text
+                Case "Sposta"
+                    ' VerticiSelezionati è vuoto (ScriviComando): Stira trasla gli oggetti interi
+                    BeginRigo("Sposta")
+                    StiraOggettiSelezionati_Core(OggettiSelezionati, dx, dy, dz, True)
+                Case "Copia"
+                    CopiaOggettiSelezionatiCore(OggettiSelezionati, dx, dy, dz, True, "Copia")
+                Case "Estrudi"
+                    ' Le routine Estrudi* registrano nel rigo aperto qui; la sorgente resta salvo SourceEstrude
+                    BeginRigo("Estrudi")
+                    For Each o In OggettiSelezionati.ToList()
+                        If TypeOf o Is Linea Then
+                            EstrudiLineaInSuperficie(CType(o, Linea), dx, dy, dz, ComandoDisegno.SourceEstrude)
+                        ElseIf TypeOf o Is Polilinea Then
+                            EstrudiPoliLineaInPoliedro(CType(o, Polilinea), dx, dy, dz, ComandoDisegno.SourceEstrude)
+                        ElseIf TypeOf o Is Superficie Then
+                            EstrudiSuperficieInPoliedro(CType(o, Superficie), dx, dy, dz, ComandoDisegno.SourceEstrude)
+                        ElseIf TypeOf o Is Curva Then
+                            EstrudiCurvaInPoliedro(CType(o, Curva), dx, dy, dz, ComandoDisegno.SourceEstrude)
+                        ElseIf TypeOf o Is Arco Then
+                            EstrudiArcoInPoliedro(CType(o, Arco), dx, dy, dz, ComandoDisegno.SourceEstrude)
+                        ElseIf TypeOf o Is Cerchio Then
+                            ' Cerchio orizzontale estruso in verticale: diventa un cilindro
+                            Dim C As Cerchio = CType(o, Cerchio)
+                            If C.Alfa = 0 AndAlso C.Beta = 0 AndAlso dx = 0 AndAlso dy = 0 Then
+                                EstrudiCerchioInCilindro(C, dx, dy, dz)
+                            Else
+                                EstrudiCerchioInPoliedro(C, dx, dy, dz, ComandoDisegno.SourceEstrude)
+                            End If
+                        End If
+                    Next
+            End Select
+        Finally
+            Cursor.Current = Cursors.Default
+        End Try
+
+        ScriviComandoStorico(Space(15) & "Comando """ & lblCmd.Text & """ Completato" & vbCr)
+        CancellaComando()
+        refreshDraw()
     End Sub
 
     ''' <summary>

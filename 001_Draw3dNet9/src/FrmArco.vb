@@ -209,6 +209,13 @@ Public Class FrmArco
 
         If pt1 <> pt2 Then
             e.Graphics.Clear(My.Settings.ColoreSfondo)
+            ' The arc is drawn as in the drawing: grid, its projected faces (fill, then outline), axes.
+            DC.Output = e.Graphics
+            DisegnaGrigliaPianoZ(DC)
+            Dim facce As New List(Of Faccia3D)
+            ProiettaFacce(facce, Arco.GeneraFacce(-1), DC)
+            facce.ForEach(Sub(f) DisegnaFaccia(f, DC))
+            If DC.DisAssi Then DisegnaAssi(New Point3D(0, 0, 0), 3, DC)
         End If
 
     End Sub
@@ -455,7 +462,9 @@ Public Class FrmArco
     End Sub
     '*****************************************************************************************************************
     Private Sub FrmArco_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If datiModificati = True Then
+        ' Under Mono the DialogResult of Button1 closes the form (FormClosing) before Button1_Click
+        ' runs, so saving must not ask to discard.
+        If datiModificati = True AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             If MsgBox("Attenzione!" & vbCrLf & "I dati inseriti non sono stati registrati" & vbCrLf & "Confermare l'uscita senza salvare?", vbQuestion + vbCritical + vbYesNo, Button1.Text & "Arco") = vbNo Then
                 e.Cancel = True
                 Exit Sub

@@ -507,7 +507,9 @@ Public Class FrmCerchio
 
     Private Sub FrmCerchioA_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Dim i As Integer
-        If datiModificati Then
+        ' Under Mono the DialogResult of Button1 closes the form (FormClosing) before Button1_Click
+        ' runs, so saving must not ask to discard.
+        If datiModificati AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             i = MsgBox("Attenzione!" & vbCrLf &
                        "I dati inseriti non sono stati registrati" & vbCrLf &
                        "Confermare l'uscita senza salvare?",

@@ -157,7 +157,6 @@ Partial Class FrmCilindro
         'Button3
         '
         Me.Button3.BackColor = System.Drawing.Color.LightGray
-        Me.Button3.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Button3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button3.Location = New System.Drawing.Point(127, 20)
         Me.Button3.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)

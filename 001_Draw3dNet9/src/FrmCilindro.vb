@@ -539,7 +539,9 @@ Public Class FrmCilindro
     ''' reverted.
     ''' </summary>
     Private Sub FrmCilindro_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If datiModificati Then
+        ' Under Mono the DialogResult of Button1 closes the form (FormClosing) before Button1_Click
+        ' runs, so saving must not ask to discard.
+        If datiModificati AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             If MsgBox("Attenzione!" & vbCrLf & "I dati inseriti non sono stati registrati" & vbCrLf & "Confermare l'uscita senza salvare?", CType(vbYesNo + vbCritical + vbQuestion, MsgBoxStyle)) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub

@@ -604,7 +604,9 @@ Public Class FrmCuboP
     End Sub
 
     Private Sub FrmCuboP_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        If datiModificati Then
+        ' Sotto Mono il DialogResult di Button1 chiude la scheda (FormClosing) prima di Button1_Click:
+        ' chi registra non deve sentirsi chiedere di uscire senza salvare.
+        If datiModificati AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             If MsgBox("Attenzione!" & vbCrLf & "I dati inseriti non sono stati registrati" & vbCrLf & "Confermare l'uscita senza salvare?", MsgBoxStyle.Question + MsgBoxStyle.Critical + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub

@@ -226,7 +226,9 @@ Prosegui1:
         PicCurva.Invalidate()
     End Sub
     Private Sub FrmCurva_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If datiModificati Then
+        ' Sotto Mono il DialogResult OK del pulsante di registrazione chiude la scheda (FormClosing)
+        ' prima del suo Click: chi registra non deve sentirsi chiedere di uscire senza salvare.
+        If datiModificati AndAlso DialogResult <> DialogResult.OK Then
             Dim Scelta As MsgBoxResult = MsgBox("Attenzione!" & vbCrLf &
                                             "I dati inseriti non sono stati registrati" & vbCrLf &
                                             "Confermare l'uscita senza salvare?", vbQuestion + vbYesNo + vbCritical)

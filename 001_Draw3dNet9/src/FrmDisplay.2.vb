@@ -93,6 +93,8 @@ Partial Public Class FrmDisplay
         ChkSnap.Checked = My.Settings.MuoviOnGrid
         ChkOrtho.Checked = My.Settings.Ortho
 
+        ' Load torna a ogni ShowDialog dell'istanza predefinita: le righe di prima si scartano.
+        DgvParam.Rows.Clear()
         DgvParam.Rows.Add("Linee", My.Settings.SpessoreLinee, ColorToString(My.Settings.ColoreLinee), My.Settings.TipoLinee)
         DgvParam.Rows.Add("Polilinee", My.Settings.SpessorePolilinee, ColorToString(My.Settings.ColorePolilinee), My.Settings.TipoPolilinee)
         DgvParam.Rows.Add("Curve", My.Settings.SpessoreLineaCurve, ColorToString(My.Settings.ColoreLineaCurve), My.Settings.TipoLineaCurve)

@@ -268,7 +268,9 @@ Partial Public Class FrmDisplay
     Private Sub FrmDisplay_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Button1 being visible is the unsaved-changes flag. Every edit handler shows it, and a
         ' successful save hides it.
-        If Button1.Visible Then
+        ' Sotto Mono il DialogResult OK del pulsante di registrazione chiude la scheda (FormClosing)
+        ' prima del suo Click: chi registra non deve sentirsi chiedere di uscire senza salvare.
+        If Button1.Visible AndAlso DialogResult <> DialogResult.OK Then
             Dim ris As Integer = MsgBox("Le modifiche apportate non sono state salvate. Vuoi chiudere comunque?", vbQuestion + vbCritical + vbYesNo, "Attenzione")
             If ris = vbNo Then
                 e.Cancel = True

@@ -173,6 +173,8 @@ Partial Public Class FrmDraw
                     End Select
                 End If
 
+                ' Invio a riga vuota, fra una selezione e l'altra, conferma come il clic destro ("<Invio>,<ClickDX>conferma").
+                If TxtComando.Text.Trim = "" AndAlso clickSin = 0 Then MouseClickDX(DCglobale) : refreshDraw() : Exit Sub
                 ' The point is typed as X;Y or X;Y;Z. When Z is omitted it defaults to
                 ' My.Settings.zGrid. For example, "10;5" gives (10;5;zGrid) and "10;5;3" gives
                 ' (10;5;3). Parts after the third are ignored. Text with no ";" gets the format

@@ -343,7 +343,9 @@ Public Class FrmImmagine
     End Sub
 
     Private Sub FrmimmagineA_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If datiModificati Then
+        ' Sotto Mono il DialogResult OK del pulsante di registrazione chiude la scheda (FormClosing)
+        ' prima del suo Click: chi registra non deve sentirsi chiedere di uscire senza salvare.
+        If datiModificati AndAlso DialogResult <> DialogResult.OK Then
             If MsgBox("Attenzione!" & vbCrLf &
                       "I dati inseriti non sono stati registrati" & vbCrLf &
                       "Confermare l'uscita senza salvare?", vbExclamation + vbYesNo) = MsgBoxResult.No Then

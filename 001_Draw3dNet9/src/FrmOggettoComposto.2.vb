@@ -97,7 +97,9 @@ Partial Public Class FrmOggettoComposto
 
     Private Sub FrmOggettoComposto_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         'Logica di chiusura check delle modifiche ai dati
-        If Me.datiModificati Then
+        ' Sotto Mono il DialogResult OK del pulsante di registrazione chiude la scheda (FormClosing)
+        ' prima del suo Click: chi registra non deve sentirsi chiedere di uscire senza salvare.
+        If Me.datiModificati AndAlso DialogResult <> DialogResult.OK Then
             If MsgBox("Attenzione!" & vbNewLine &
                           "I dati inseriti non sono stati registrati" _
                           & vbNewLine & "Confermare l'uscita senza salvare?",

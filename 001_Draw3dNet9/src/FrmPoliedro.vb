@@ -81,10 +81,14 @@ Public Class FrmPoliedro
     Private Sub FrmPoliedro_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' BtnRegistra and BtnAnnulla carry a DialogResult, so clicking them starts a close even
         ' when their handler wants the dialog to stay open. This flag cancels that close.
-        If MantieniFrmAttivo Then
+        ' Sotto Mono il Cancel del pulsante Annulla di un pannello (CancelButton) chiude la scheda prima
+        ' del suo Click, che poi imposta MantieniFrmAttivo: qui si riconosce dal CancelButton del pannello.
+        If MantieniFrmAttivo OrElse (DialogResult = DialogResult.Cancel AndAlso CancelButton IsNot Nothing AndAlso CancelButton IsNot BtnAnnulla) Then
             e.Cancel = True
         Else
-            If datiModificati Then
+            ' Sotto Mono il DialogResult OK del pulsante di registrazione chiude la scheda (FormClosing)
+            ' prima del suo Click: chi registra non deve sentirsi chiedere di uscire senza salvare.
+            If datiModificati AndAlso DialogResult <> DialogResult.OK Then
                 If MsgBox("Attenzione!" & vbCrLf & "I dati inseriti non sono stati registrati" & vbCrLf & "Confermare l'uscita senza salvare?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     e.Cancel = True
                     Exit Sub

@@ -223,7 +223,10 @@ Public Class FrmPolilinea
         ' While the point panel is open, Enter registers the point and Esc closes only the panel,
         ' not the form.
         Me.AcceptButton = BtnRegPunto
+        ' CancelButton gives the button DialogResult Cancel, which would close the whole form;
+        ' Chiudi must close only the point panel.
         Me.CancelButton = BtnAnnullaPunto
+        BtnAnnullaPunto.DialogResult = DialogResult.None
         TSpunti.Visible = False
 
         TextBox1.Text = ""
@@ -250,6 +253,7 @@ Public Class FrmPolilinea
 
         Me.AcceptButton = BtnRegPunto
         Me.CancelButton = BtnAnnullaPunto
+        BtnAnnullaPunto.DialogResult = DialogResult.None
         TSpunti.Visible = False
         TextBox1.Select()
     End Sub
@@ -271,6 +275,7 @@ Public Class FrmPolilinea
 
         Me.AcceptButton = BtnRegPunto
         Me.CancelButton = BtnAnnullaPunto
+        BtnAnnullaPunto.DialogResult = DialogResult.None
         TSpunti.Visible = False
         ' Focus goes to the button, so Enter confirms the removal without editing the coordinates.
         BtnRegPunto.Select()
@@ -332,6 +337,7 @@ Public Class FrmPolilinea
 
                 Me.AcceptButton = BtnRegPunto
                 Me.CancelButton = BtnAnnullaPunto
+                BtnAnnullaPunto.DialogResult = DialogResult.None
                 TextBox1.Focus()
 
             Case "Modifica", "Registra Modifica"
@@ -426,7 +432,9 @@ Public Class FrmPolilinea
 
     Private Sub FrmPolilinea_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
-        If datiModificati Then
+        ' Under Mono the DialogResult of Button1 closes the form (FormClosing) before Button1_Click
+        ' runs, so saving must not ask to discard.
+        If datiModificati AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             If MsgBox("Attenzione!" & vbNewLine & "I dati inseriti non sono stati registrati" & vbNewLine &
                 "Confermare l'uscita senza salvare?",
                 vbQuestion Or vbYesNo Or vbCritical) = vbNo Then

@@ -504,7 +504,9 @@ Public Class FrmSfera
     End Sub
 
     Private Sub FrmSfera_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        If datiModificati Then
+        ' Sotto Mono il DialogResult di Button1 chiude la scheda (FormClosing) prima di Button1_Click:
+        ' chi registra non deve sentirsi chiedere di uscire senza salvare.
+        If datiModificati AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             If MsgBox("Attenzione!" & vbCrLf &
                    "I dati inseriti non sono stati registrati" & vbCrLf &
                    "Confermare l'uscita senza salvare?", vbExclamation + vbYesNo) = vbNo Then

@@ -596,11 +596,15 @@ Public Class FrmSuperficie
 
     Private Sub FrmSuperficie_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' The close is refused here whenever a point panel was last closed with its Chiudi button.
-        If MantieniFrmAttivo Then
+        ' Sotto Mono il Cancel del pulsante Chiudi del pannello (CancelButton) chiude la scheda prima del
+        ' suo Click, che poi imposta MantieniFrmAttivo: qui si riconosce dal CancelButton del pannello.
+        If MantieniFrmAttivo OrElse (DialogResult = DialogResult.Cancel AndAlso CancelButton IsNot Nothing AndAlso CancelButton IsNot Button2) Then
             ' mantieni attivo sempre, pressionato pulsante ANNULLA
             e.Cancel = True
         Else
-            If datiModificati Then
+            ' Sotto Mono il DialogResult OK del pulsante di registrazione chiude la scheda (FormClosing)
+            ' prima del suo Click: chi registra non deve sentirsi chiedere di uscire senza salvare.
+            If datiModificati AndAlso DialogResult <> DialogResult.OK Then
                 Dim risp As MsgBoxResult = MsgBox("Attenzione!" & vbCrLf & "I dati inseriti non sono stati registrati" & vbCrLf & "Confermare l'uscita senza salvare?", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question)
                 If risp = MsgBoxResult.No Then
                     e.Cancel = True

@@ -453,7 +453,9 @@ Public Class FrmTesto
     End Sub
 
     Private Sub FrmTesto_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If datiModificati Then
+        ' Sotto Mono il DialogResult OK del pulsante di registrazione chiude la scheda (FormClosing)
+        ' prima del suo Click: chi registra non deve sentirsi chiedere di uscire senza salvare.
+        If datiModificati AndAlso DialogResult <> DialogResult.OK Then
             ' The style 52 is vbYesNo plus vbExclamation (4 + 48); answering No cancels the close
             ' and also skips saving the window position.
             If MsgBox("Attenzione!" & vbCrLf & _

@@ -87,7 +87,7 @@ Public Class RecentFileCard
         g.PixelOffsetMode = PixelOffsetMode.HighQuality
 
         ' Calcola DPI
-        Dim scale As Single = CSng(DeviceDpi) / 96.0F
+        Dim scale As Single = g.DpiX / 96.0F ' DpiX del Graphics: DeviceDpi manca sotto Mono
 
         Dim rc As Rectangle = ClientRectangle
         ' Shrinking by one pixel keeps most of the centered border stroke inside the client area.

@@ -28,6 +28,7 @@ Partial Class SplashScreen1
         LblNome = New System.Windows.Forms.Label()
         LblVersione = New System.Windows.Forms.Label()
         Timer1 = New System.Windows.Forms.Timer(components)
+        FlpCard = New System.Windows.Forms.FlowLayoutPanel()
         CType(PicEsci, ComponentModel.ISupportInitialize).BeginInit()
         CType(PictureBox1, ComponentModel.ISupportInitialize).BeginInit()
         SuspendLayout()
@@ -38,7 +39,7 @@ Partial Class SplashScreen1
         PicEsci.BackColor = Color.Transparent
         PicEsci.Cursor = Cursors.Hand
         PicEsci.Image = My.Resources.Resources.chiudiX
-        PicEsci.Location = New Point(572, 4)
+        PicEsci.Location = New Point(882, 4)
         PicEsci.Name = "PicEsci"
         PicEsci.Size = New Size(24, 24)
         PicEsci.SizeMode = PictureBoxSizeMode.Zoom
@@ -82,16 +83,28 @@ Partial Class SplashScreen1
         Timer1.Enabled = True
         Timer1.Interval = 3000
         ' 
+        ' FlpCard
+        ' 
+        FlpCard.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Right
+        FlpCard.AutoScroll = True
+        FlpCard.FlowDirection = FlowDirection.TopDown
+        FlpCard.Location = New Point(600, 32)
+        FlpCard.Name = "FlpCard"
+        FlpCard.Size = New Size(310, 368)
+        FlpCard.TabIndex = 4
+        FlpCard.WrapContents = False
+        ' 
         ' SplashScreen1
         ' 
         AutoScaleDimensions = New SizeF(7F, 15F)
         AutoScaleMode = AutoScaleMode.Font
         BackColor = Color.White
-        ClientSize = New Size(600, 400)
+        ClientSize = New Size(910, 400)
         Controls.Add(PicEsci)
         Controls.Add(PictureBox1)
         Controls.Add(LblNome)
         Controls.Add(LblVersione)
+        Controls.Add(FlpCard)
         Cursor = Cursors.AppStarting
         FormBorderStyle = FormBorderStyle.None
         Name = "SplashScreen1"
@@ -110,4 +123,5 @@ Partial Class SplashScreen1
     Friend WithEvents LblNome As Label
     Friend WithEvents LblVersione As Label
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents FlpCard As FlowLayoutPanel
 End Class

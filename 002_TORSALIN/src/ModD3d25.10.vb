@@ -183,7 +183,10 @@ Partial Public Module ModD3d25
         For Each P In Poliedri
             Tutte.AddRange(P.GeneraFacce(-1))
         Next
+        ' I figli di un composto vengono dal composto (che applica la sua rotazione), non due volte
+        Tutte.RemoveAll(Function(f) f.OggettoOrigine IsNot Nothing AndAlso f.OggettoOrigine.IdOggettoPadre <> -1)
         For Each OC In OggettiComposti
+            If OC.IdOggettoPadre <> -1 Then Continue For
             Tutte.AddRange(OC.GeneraFacce(-1))
         Next
         Return Tutte

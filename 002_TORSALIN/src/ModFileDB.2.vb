@@ -250,6 +250,7 @@ Partial Public Module ModFileDB
                             .ColoreRifObj = StringToColor(CStr(Lettore("Colore"))),
                             .Spessore = CSng(Lettore("Spessore")),
                             .TipoTratteggio = CStr(Lettore("TipoTratteggio")),
+                            .Raccordo = If(IsDBNull(Lettore("Raccordo")), "Lineare", CStr(Lettore("Raccordo"))),
                             .IdOggettoPadre = CInt(Lettore("IdOggettoPadre")),
                             .ZOrder = CInt(Lettore("ZOrder")),
                             .Hide = CBool(Lettore("Hide")),

@@ -127,6 +127,7 @@ Partial Public Module ModFileDB
                             .ColoreRifObj = GetColor(rd, "Colore", Color.Black),
                             .Spessore = GetFlt(rd, "Spessore", 1),
                             .TipoTratteggio = GetStr(rd, "TipoTratteggio", ""),
+                            .Raccordo = GetStr(rd, "Raccordo", "Lineare"),
                             .ZOrder = GetInt(rd, "ZOrder", 0), .Hide = GetBool(rd, "Hide", False)
                             })
                             Loop

@@ -42,7 +42,7 @@ Public Module ModOsnap
     Public Sub MarkOggettiPerSnapDirtyIfChanged(facce As List(Of Faccia3D))
         Dim firma As Integer = facce.Count
         For Each f In facce
-            If f.OggettoOrigine IsNot Nothing Then firma = firma * 31 + f.OggettoOrigine.ID
+            If f.OggettoOrigine IsNot Nothing Then firma = CInt((firma * 31L + f.OggettoOrigine.ID) Mod Integer.MaxValue)
         Next
         If firma <> firmaFacceSnap Then
             firmaFacceSnap = firma

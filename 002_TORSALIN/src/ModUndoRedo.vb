@@ -1191,6 +1191,8 @@ Public Module ModUndoRedo
                 ' The cursor moves only after Commit succeeds, so after a rollback it still points
                 ' at the same row. Undoing row 0 leaves the cursor at -1.
                 tr.Commit()
+                ' I composti ripresi dalle istantanee ritrovano i figli dalle liste (come in LeggiFile)
+                AssociaFigliAComposti()
 
                 ' Successo → sposta cursore a livello precedente
                 PosizioneUR = PosizioneUR - 1
@@ -1267,6 +1269,8 @@ Public Module ModUndoRedo
                 Next
 
                 tr.Commit()
+                ' I composti ripresi dalle istantanee ritrovano i figli dalle liste (come in LeggiFile)
+                AssociaFigliAComposti()
 
                 ' Successo → sposta cursore al rigo successivo
                 PosizioneUR = next_idx
@@ -1314,7 +1318,7 @@ Public Module ModUndoRedo
         End If
     End Sub
 
-    ' Helper: Applica "modificato" ⇒ UPDATE in DB + memoria
+    ' Helper: Applica "modificato" ⇒ UPDATE (o INSERT se la riga manca) in DB + memoria
     Private Sub ApplicaUpdateDaOggetto(obj As IOggettoDraw,
                                    Optional trans As SQLiteTransaction = Nothing)
         ' Memory is updated by removing the old object and adding the snapshot instance. The
@@ -1322,10 +1326,12 @@ Public Module ModUndoRedo
         ' previous instance no longer points into the drawing.
         If obj Is Nothing Then Exit Sub
         ReplaceInMemoria(obj)
+        ' Upsert sull'ID, come la memoria: nel Redo un figlio scollegato (ModifiedPost) torna anche
+        ' se la cancellazione del composto (DeletedAnte, applicata prima) lo ha tolto dal DB a cascata.
         If trans IsNot Nothing Then
-            DB_ModificaOggetto(obj, trans)
+            DB_AggiungiOggetto(obj, trans, obj.ID)
         Else
-            DB_ModificaOggetto(obj, Nothing)
+            DB_AggiungiOggetto(obj, obj.ID)
         End If
     End Sub
 
@@ -1549,6 +1555,12 @@ Public Module ModUndoRedo
         If o Is Nothing Then Exit Sub
         RimuoviDaMemoria(o) ' toglie il precedente (se c’era)
         InserisciInMemoria(o) ' inserisce la "verità DB"
+        ' I figli viaggiano dentro l'istantanea del composto: prendono il posto di quelli nelle liste
+        If TypeOf o Is OggettoComposto AndAlso DirectCast(o, OggettoComposto).Figli IsNot Nothing Then
+            For Each figlio In DirectCast(o, OggettoComposto).Figli
+                ReplaceInMemoria(figlio)
+            Next
+        End If
     End Sub
 
 #End Region

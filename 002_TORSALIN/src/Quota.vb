@@ -151,7 +151,7 @@ Public Class Quota
         End If
         Dim t As New Testo With {
             .Posizione = New Point3D(pM.X, pM.Y, pM.Z),
-            .Gamma = gammaTesto - Angolo,
+            .Gamma = gammaTesto + Angolo,
             .Contenuto = txt,
             .Carattere = f,
             .Colore = Colore,

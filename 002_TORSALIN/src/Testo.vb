@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Testo posto nello spazio 3D. Il riquadro del testo sta nel piano XY locale con il vertice in
 ''' basso a sinistra in Posizione, la larghezza lungo X e l'altezza lungo Y; Alfa, Beta e Gamma lo
-''' ruotano attorno a Posizione. L'altezza di una riga vale Carattere.SizeInPoints × K_WORLD_PER_POINT
-''' in unità del modello (la stessa scala del testo delle quote).
+''' ruotano attorno a Posizione. Le misure sono quelle di DisegnaTesto: l'em del carattere vale
+''' Carattere.SizeInPoints × K_WORLD_PER_POINT in unità del modello (la stessa scala del testo delle quote).
 ''' </summary>
 Public Class Testo
     Implements IOggettoDraw
@@ -80,27 +80,27 @@ Public Class Testo
     ''' del piano locale.
     ''' </summary>
     Private Function VerticiRiquadro() As Point3D()
-        Dim f As Font = If(Carattere, New Font("Arial", 8.0F, FontStyle.Regular, GraphicsUnit.Point))
-        ' Altezza di una riga in unità del modello
-        Dim PR As Single = f.SizeInPoints * K_WORLD_PER_POINT
+        ' Stesse misure di DisegnaTesto: em del carattere nel mondo, righe distanziate dell'interlinea
+        ' della famiglia (per Interlinea se > 0), larghezza del percorso delle righe
+        Dim famiglia As FontFamily = If(Carattere Is Nothing, New FontFamily("Arial"), Carattere.FontFamily)
+        Dim stile As FontStyle = If(Carattere Is Nothing, FontStyle.Regular, Carattere.Style)
+        Dim punti As Single = If(Carattere Is Nothing, 10.0F, Carattere.SizeInPoints)
+        If Not famiglia.IsStyleAvailable(stile) Then stile = FontStyle.Regular
+        Dim rigaEm As Double = famiglia.GetLineSpacing(stile) / CDbl(famiglia.GetEmHeight(stile))
+        If Interlinea > 0 Then rigaEm *= Interlinea
+        Dim k As Double = punti * K_WORLD_PER_POINT / 100    ' mondo per unità del percorso (em = 100)
         Dim righe As List(Of String) = RigheTesto()
 
-        ' Misura in pixel su una bitmap a parte, poi riporta alla scala del modello
         Dim W As Single = 0
-        Using bmp As New Bitmap(1, 1)
-            Using g As Graphics = Graphics.FromImage(bmp)
-                Dim sf As StringFormat = StringFormat.GenericTypographic
-                Dim hRiga As Single = g.MeasureString("Ag", f, 0, sf).Height
-                If hRiga > 0.001F Then
-                    For Each r In righe
-                        Dim wr As Single = g.MeasureString(r, f, 0, sf).Width * PR / hRiga
-                        If wr > W Then W = wr
-                    Next
-                End If
+        Using gp As New Drawing2D.GraphicsPath()
+            Using sf As StringFormat = CType(StringFormat.GenericTypographic.Clone(), StringFormat)
+                For i As Integer = 0 To righe.Count - 1
+                    If righe(i) <> "" Then gp.AddString(righe(i), famiglia, CInt(stile), 100, New PointF(0, CSng(i * rigaEm * 100)), sf)
+                Next
             End Using
+            If gp.PointCount > 0 Then W = CSng(Math.Max(0, gp.GetBounds().Right) * k)
         End Using
-        Dim passoRiga As Single = PR * If(Interlinea > 0, Interlinea, 1.0F)
-        Dim H As Single = PR + (righe.Count - 1) * passoRiga
+        Dim H As Single = CSng(righe.Count * rigaEm * 100 * k)
 
         Dim p() As Point3D = {
             New Point3D(0, 0, 0),

@@ -8,6 +8,28 @@ Imports TORSALIN.ModFileDB
 ''' </summary>
 Public Module Ambiente
 
+    Sub New()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf SenzaFinalizzatoriDelleBarre
+        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf SenzaFinalizzatoriDelleBarre
+    End Sub
+
+    ''' <summary>
+    ''' La finestra principale resta aperta fino alla fine delle prove (FinestraConProgetto): sotto Mono,
+    ''' allo scaricamento, il finalizzatore di una ToolStripTextBox rifà il layout della sua barra già
+    ''' finalizzata e l'eccezione chiude il runner prima del riepilogo. Le caselle delle barre dei form
+    ''' aperti non vanno finalizzate.
+    ''' </summary>
+    Private Sub SenzaFinalizzatoriDelleBarre(sender As Object, e As EventArgs)
+        Dim conFigli As Func(Of Control, IEnumerable(Of Control)) = Nothing
+        conFigli = Function(c) {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) conFigli(x)))
+        For Each f In Application.OpenForms.Cast(Of Form)().ToArray()
+            For Each ospite In conFigli(f).OfType(Of ToolStrip)().SelectMany(Function(t) t.Items.OfType(Of ToolStripControlHost)())
+                GC.SuppressFinalize(ospite)
+                GC.SuppressFinalize(ospite.Control)
+            Next
+        Next
+    End Sub
+
     ''' <summary>Crea e apre un progetto vuoto con lo schema del programma; ne restituisce il percorso.</summary>
     Public Function NuovoProgetto() As String
         If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then cnn.Close()

@@ -7,6 +7,10 @@ Public Class AvvioTests
     ''' <summary>Avvia il programma come fa Main; a finestra aperta (splash chiuso) legge ciò che serve e la chiude.</summary>
     Private Shared Function Avvia(argomenti As String(), leggi As Func(Of FrmDraw, Object)) As Object
         ImpostazioniDiProva()
+        ' una finestra lasciata da altre prove non rifarebbe l'avvio: si parte da una nuova, con una
+        ' scheda comandi nuova (quella vecchia è chiusa con la sua finestra)
+        Global.Draw3d_Net9.My.MyProject.Forms.FrmDraw = Nothing
+        ModDraw3D.CardCmd = New CardComandi
         Dim visto As Object = Nothing
         Dim timer As New Timer With {.Interval = 500}
         AddHandler timer.Tick,
@@ -23,24 +27,33 @@ Public Class AvvioTests
             End Sub
         timer.Start()
         Call New Global.Draw3d_Net9.My.MyApplication().Run(argomenti)
+        ModDraw3D.CardCmd = New CardComandi
         If TypeOf visto Is Exception Then Throw New Exception("lettura fallita", CType(visto, Exception))
         Return visto
     End Function
 
     <Fact>
     Public Sub LaFinestraPrincipaleSiApreConBarreAreaDiDisegnoERigaComandi()
-        With Global.Draw3d_Net9.My.MySettings.Default
-            .passoGrid = 2.5F
-            .DisCubi = False
-            .HeightBarraSup = 70
-        End With
-
-        Dim v = CType(Avvia(New String() {},
+        Dim impostazioni = Global.Draw3d_Net9.My.MySettings.Default
+        Dim prima = (impostazioni.passoGrid, impostazioni.DisCubi, impostazioni.HeightBarraSup)
+        impostazioni.passoGrid = 2.5F
+        impostazioni.DisCubi = False
+        impostazioni.HeightBarraSup = 70
+        Dim v As Object()
+        Try
+            v = CType(Avvia(New String() {},
             Function(f) New Object() {
                 f.TSdraw.Items.Count > 0 AndAlso f.TSedita.Items.Count > 0 AndAlso f.TSfile.Items.Count > 0,
                 f.PictureBox1.Width > 0 AndAlso f.PictureBoxOverlay.Parent Is f.PictureBox1,
                 f.TxtComando.Visible AndAlso f.LblComando.Text = "Comando:",
                 f.TSpassoGrid.Text, f.FlowLayoutPanel1.Height, TORSALIN.ModD3d25.DCglobale.DisCubi, f.Text}), Object())
+        Finally
+            impostazioni.passoGrid = prima.Item1
+            impostazioni.DisCubi = prima.Item2
+            impostazioni.HeightBarraSup = prima.Item3
+            TORSALIN.ModD3d25.DCglobale.passoGrid = prima.Item1
+            TORSALIN.ModD3d25.DCglobale.DisCubi = prima.Item2
+        End Try
 
         Assert.True(CBool(v(0)), "barre")
         Assert.True(CBool(v(1)), "area di disegno")

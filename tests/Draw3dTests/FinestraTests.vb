@@ -1,0 +1,235 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Draw3d_Net9
+Imports TORSALIN.ModFileDB
+
+''' <summary>
+''' I lavori della finestra principale come li fa l'utente: un comando avviato dal suo pulsante e
+''' completato con i punti scritti nella riga di comando, viste e visibilità dai menu, annulla/ripeti,
+''' una proprietà scritta nella barra laterale, Sposta/Copia/Estrudi dalla scheda comandi.
+''' </summary>
+Public Class FinestraTests
+    Implements IDisposable
+
+    Private ReadOnly f As FrmDraw
+    ''' <summary>Messaggi o dialoghi comparsi durante la prova: chiusi e riportati come errore.</summary>
+    Private ReadOnly dialoghi As New List(Of String)
+    Private ReadOnly guardia As New Timer With {.Interval = 300}
+
+    Public Sub New()
+        f = FinestraConProgetto()
+        AddHandler guardia.Tick, AddressOf ChiudiDialoghi
+        guardia.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        guardia.Stop()
+        guardia.Dispose()
+        ModDraw3D.CancellaComando()
+        Assert.True(dialoghi.Count = 0, String.Join(vbLf, dialoghi))
+    End Sub
+
+    Private Sub ChiudiDialoghi(sender As Object, e As EventArgs)
+        For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso Not TypeOf x Is FrmDraw AndAlso Not TypeOf x Is SplashScreen1).ToList()
+            dialoghi.Add(d.GetType().Name & " " & d.Text & ": " & String.Join(" ", d.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+            d.Close()
+        Next
+    End Sub
+
+    ''' <summary>Scrive il testo nella riga di comando e preme Invio (evento KeyPress).</summary>
+    Private Sub Scrivi(testo As String)
+        f.TxtComando.Text = testo
+        Evento(f.TxtComando, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+    End Sub
+
+    ''' <summary>Solleva l'evento del controllo come farebbe Windows Forms (metodo On...).</summary>
+    Private Shared Sub Evento(c As Control, metodo As String, e As EventArgs)
+        c.GetType().GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public,
+                              Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
+    End Sub
+
+    Private Sub ClicDestro()
+        Evento(f.PictureBoxOverlay, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0))
+    End Sub
+
+    ''' <summary>Finestra di selezione scritta: due angoli attorno all'origine.</summary>
+    Private Sub Seleziona()
+        Scrivi("-5;-5;0")
+        Scrivi("15;15;0")
+    End Sub
+
+    ''' <summary>Un cubo di lato 10 nell'origine, già nel progetto.</summary>
+    Private Shared Function AggiungiCubo() As Cubo
+        Dim c As New Cubo With {.Lato = 10}
+        Cubi.Add(c)
+        DB_AggiungiOggetto(c)
+        ModDraw3D.refreshDraw()
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub UnCuboDalPulsanteConIPuntiScrittiEntraNellaListaENelFile()
+        f.TScubo.PerformClick()
+        Assert.Equal("Disegna Cubo", ComandoDisegno.Descr)
+        Scrivi("1;2;0")
+        Scrivi("11;2;0")
+
+        Dim c = Assert.Single(Cubi)
+        Assert.Equal(10, c.Lato, 4)
+        Assert.Equal(1, c.Posizione.X, 4)
+        Assert.Equal(10, DB_LeggiCubo(c.ID).Lato, 4)
+        Assert.Equal("", ComandoDisegno.Descr)
+    End Sub
+
+    <Fact>
+    Public Sub UnaVistaGiraIlDisegnoAttornoAlCentroEUnaVoceVisibilitaToglieIlTipo()
+        Dim c = AggiungiCubo()
+        Try
+            f.SEToolStripMenuItem.PerformClick()
+            Assert.Equal(300, DCglobale.angRotX, 3)
+            Assert.Equal(300, DCglobale.angRotZ, 3)
+            ' il punto al centro dell'area resta al centro nella vista nuova
+            Dim P = InvertiCoordinate(f.PictureBox1.Width / 2, f.PictureBox1.Height / 2)
+            f.NEToolStripMenuItem.PerformClick()
+            Assert.Equal(210, DCglobale.angRotZ, 3)
+            Dim q = DCglobale.WorldToScreen(P)
+            Assert.Equal(f.PictureBox1.Width / 2, q.X, 1)
+            Assert.Equal(f.PictureBox1.Height / 2, q.Y, 1)
+
+            f.TSzoomTutto.PerformClick()
+            AggiornaFacceVisibili(DCglobale)
+            Assert.Contains(FacceVisibili, Function(x) x.OggettoOrigine Is c)
+            f.ViewCubi.PerformClick()
+            Assert.False(DCglobale.DisCubi)
+            AggiornaFacceVisibili(DCglobale)
+            Assert.DoesNotContain(FacceVisibili, Function(x) x.OggettoOrigine Is c)
+        Finally
+            If Not f.ViewCubi.Checked Then f.ViewCubi.PerformClick()
+            f.TSvisibilita.HideDropDown()
+            f.TShome.PerformClick()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConMoltiOggettiLeFacceVisibiliSiAggiornanoSenzaErrori()
+        For i = 0 To 9
+            Dim c As New Cubo With {.Lato = 2, .Posizione = New Point3D(i * 3, 0, 0)}
+            Cubi.Add(c)
+            DB_AggiungiOggetto(c)
+        Next
+        f.TSzoomTutto.PerformClick()
+        AggiornaFacceVisibili(DCglobale)
+        Assert.Equal(10, FacceVisibili.Select(Function(x) x.OggettoOrigine).Distinct().Count())
+    End Sub
+
+    <Fact>
+    Public Sub AnnullaERipetiTolgonoERimettonoLOggettoNellaListaENelFile()
+        f.TScubo.PerformClick()
+        Scrivi("0;0;0")
+        Scrivi("10;0;0")
+        Dim id = Assert.Single(Cubi).ID
+
+        f.TSundo.PerformClick()
+        Assert.Empty(Cubi)
+        Assert.Null(DB_LeggiCubo(id))
+
+        f.TSredo.PerformClick()
+        Assert.Equal(10, Assert.Single(Cubi).Lato, 4)
+        Assert.NotNull(DB_LeggiCubo(Cubi(0).ID))
+    End Sub
+
+    <Fact>
+    Public Sub UnaProprietaScrittaNellaBarraLateraleArrivaAllOggettoEAlFile()
+        Dim c = AggiungiCubo()
+        f.TSproprieta.PerformClick()
+        Seleziona()
+        ClicDestro()
+        Dim nodo = f.TreeViewProprieta.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Lato ="))
+
+        Evento(f.TreeViewProprieta, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 1, 5, 5))
+        Assert.True(Attendi(Function() f.TextBoxEditNodo.Visible), "editor del nodo")
+        f.TextBoxEditNodo.Text = "15"
+        Evento(f.TextBoxEditNodo, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+
+        Assert.Equal(15, c.Lato)
+        Assert.Equal(15, DB_LeggiCubo(c.ID).Lato)
+        Assert.Equal("Lato = 15", nodo.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SpostaDallaSchedaComandiMuoveLOggettoSelezionatoELAnnullaLoRiporta()
+        Dim c = AggiungiCubo()
+        f.TSsposta.PerformClick()
+        Assert.True(ModDraw3D.CardCmd.Visible)
+        Seleziona()
+        Assert.Contains(c, OggettiSelezionati)
+        ClicDestro()          ' scheda sul tab Punti: si chiede il Punto Base
+        Scrivi("0;0;0")
+        Scrivi("5;0;0")
+
+        Assert.Equal(5, c.Posizione.X, 4)
+        Assert.Equal(5, DB_LeggiCubo(c.ID).Posizione.X, 4)
+        Assert.False(ModDraw3D.CardCmd.Visible)
+        Assert.Equal("", ComandoDisegno.Descr)
+
+        f.TSundo.PerformClick()
+        Assert.Equal(0, Assert.Single(Cubi).Posizione.X, 4)
+        Assert.Equal(0, DB_LeggiCubo(c.ID).Posizione.X, 4)
+    End Sub
+
+    <Fact>
+    Public Sub CopiaEdEstrudiDallaSchedaCreanoOggettiNuoviELascianoLOriginale()
+        Dim c = AggiungiCubo()
+        Dim l As New Linea With {.Punto1 = New Point3D(0, 0, 0), .Punto2 = New Point3D(10, 0, 0)}
+        Linee.Add(l)
+        DB_AggiungiOggetto(l)
+
+        ' Copia del solo cubo con lo spostamento del tab Delta e il pulsante Applica
+        f.TScopia.PerformClick()
+        Seleziona()
+        OggettiSelezionati.Remove(l)
+        With ModDraw3D.CardCmd
+            .TabControl1.SelectedIndex = 0
+            .TxtDx.Text = "20"
+            .BtnApplica.PerformClick()
+        End With
+        Assert.Equal(2, Cubi.Count)
+        Assert.Equal(0, c.Posizione.X, 4)
+        Assert.Equal(20, Cubi(1).Posizione.X, 4)
+        Assert.Equal(20, DB_LeggiCubo(Cubi(1).ID).Posizione.X, 4)
+
+        ' Estrudi prende solo la linea e ne fa una superficie alta 5
+        f.TSestrudi.PerformClick()
+        Seleziona()
+        Assert.Equal({l}, OggettiSelezionati.ToArray())
+        With ModDraw3D.CardCmd
+            .TabControl1.SelectedIndex = 0
+            .TxtDx.Text = "0"           ' il tab Delta tiene i valori dell'ultima volta
+            .TxtDz.Text = "5"
+            .BtnApplica.PerformClick()
+        End With
+        Dim s = Assert.Single(Superfici)
+        Assert.Contains(s.Vertici, Function(p) p.X = 10 AndAlso p.Z = 5)
+        Assert.NotNull(DB_LeggiSuperficie(s.ID))
+        Assert.Same(l, Assert.Single(Linee))
+
+        f.TSundo.PerformClick()
+        Assert.Empty(Superfici)
+    End Sub
+
+    <Fact>
+    Public Sub NellaRigaDiComandoInvioVuotoConfermaLaSelezioneEdEscRichiedeIlPuntoBase()
+        AggiungiCubo()
+        f.TSsposta.PerformClick()
+        Seleziona()
+        Scrivi("")
+        Assert.Equal("1", ModDraw3D.SetPointCardCmd)
+
+        Scrivi("2;2;0")
+        Assert.Equal("2", ModDraw3D.SetPointCardCmd)
+        Evento(f.TxtComando, "OnKeyPress", New KeyPressEventArgs(ChrW(27)))
+        Assert.Equal("1", ModDraw3D.SetPointCardCmd)
+        Assert.Equal("Sposta", ComandoDisegno.Descr)
+        Assert.Equal("", ModDraw3D.CardCmd.TxtX1.Text)
+    End Sub
+End Class

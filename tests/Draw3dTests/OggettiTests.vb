@@ -1,0 +1,185 @@
+''' <summary>
+''' Le regole proprie delle sei entità (Polilinea, Superficie, Testo, Quota, Parallelepipedo,
+''' Poliedro) su cui poggiano disegno, esplodi, copia e sposta.
+''' </summary>
+Public Class OggettiTests
+
+    Private Shared Sub UgualePunto(x As Double, y As Double, z As Double, p As Point3D)
+        Assert.Equal(x, p.X, 4)
+        Assert.Equal(y, p.Y, 4)
+        Assert.Equal(z, p.Z, 4)
+    End Sub
+
+    <Fact>
+    Public Sub ParallelepipedoGeneraSeiFacceDaiVerticiRuotatiAttornoAPosizione()
+        Dim par As New Parallelepipedo With {
+            .Posizione = New Point3D(1, 2, 3), .Lunghezza = 4, .Larghezza = 2, .Altezza = 1, .Gamma = 90,
+            .ColoreBaseInferiore = Color.Red, .ColoreBaseSuperiore = Color.Green, .ColoreLati = Color.Blue}
+        Dim facce = par.GeneraFacce()
+
+        Assert.Equal(6, facce.Count)
+        Assert.All(facce, Sub(f) Assert.Equal(4, f.Punti3D.Length))
+        Assert.Equal({Color.Red, Color.Green, Color.Blue, Color.Blue, Color.Blue, Color.Blue}, facce.Select(Function(f) f.Colore).ToArray())
+        ' Lunghezza lungo X locale, girata di 90° attorno a Z: va lungo +Y; Larghezza va lungo -X
+        UgualePunto(1, 6, 3, facce(0).Punti3D(1))
+        UgualePunto(-1, 6, 3, facce(0).Punti3D(2))
+        Assert.All(facce(1).Punti3D, Sub(p) Assert.Equal(4, p.Z, 4))
+        Dim box = par.GetBox3D()
+        UgualePunto(-1, 2, 3, box.Min)
+        UgualePunto(1, 6, 4, box.Max)
+    End Sub
+
+    <Fact>
+    Public Sub PoliedroFaccePrendonoIVerticiDaIndiciABase1EScartanoQuelliFuori()
+        Dim pol As New Poliedro With {.Descrizione = "Tetra"}
+        pol.AggiungiVertice(0, 0, 0) : pol.AggiungiVertice(1, 0, 0) : pol.AggiungiVertice(0, 1, 0) : pol.AggiungiVertice(0, 0, 1)
+        pol.AggiungiFaccia({1, 2, 3})
+        pol.AggiungiFaccia({1, 2, 9})       ' un indice fuori: restano 2 vertici, nessuna faccia
+        pol.AggiungiFaccia({0, 2, 3, 4})    ' lo 0 non è un vertice: restano 2, 3, 4
+
+        Dim facce = pol.GeneraFacce()
+        Assert.Equal(2, facce.Count)
+        Assert.Equal({pol.Vertici(0), pol.Vertici(1), pol.Vertici(2)}, facce(0).Punti3D)
+        Assert.Equal({pol.Vertici(1), pol.Vertici(2), pol.Vertici(3)}, facce(1).Punti3D)
+        Assert.All(facce, Sub(f) Assert.Same(pol, f.OggettoOrigine))
+
+        ' La copia prende un nome nuovo fra quelli dei poliedri
+        Dim nomi As New HashSet(Of String) From {"Tetra", "Tetra - Copia"}
+        Assert.Equal("Tetra - Copia 2", CType(pol.CopiaTraslata(0, 0, 0, nomi, Nothing), Poliedro).Descrizione)
+    End Sub
+
+    <Fact>
+    Public Sub QuotaSiScomponeInLineeSimboliETestoAlCentro()
+        Dim q As New Quota With {.Punto1 = New Point3D(0, 0, 0), .Punto2 = New Point3D(4, 0, 0),
+                                 .Stile = "Freccia Aperta", .Dimensione = 1, .Angolo = 30, .Colore = Color.Red}
+        Dim ogg = q.CreaOggettiElementariQuota()
+
+        ' 2 tratti della linea di quota, 2 riferimenti, 4 tratti delle frecce aperte, il testo
+        Assert.Equal(8, ogg.OfType(Of Linea)().Count())
+        Dim t = Assert.Single(ogg.OfType(Of Testo)())
+        Assert.Equal(9, ogg.Count)
+        Assert.Equal(4.0.ToString("0.00"), t.Contenuto)
+        Assert.All(ogg.OfType(Of Linea)(), Sub(l) Assert.Equal(Color.Red, l.Colore))
+        ' Il testo è centrato sul punto medio e girato di Angolo come lo disegna DisegnaQuota
+        Dim b = t.GetBox3D()
+        Assert.Equal(2, (b.Min.X + b.Max.X) / 2, 3)
+        Assert.Equal(0, (b.Min.Y + b.Max.Y) / 2, 3)
+        Assert.Equal(30, t.Gamma, 3)
+        ' La linea di quota lascia il posto al testo: nessun tratto passa per il punto medio
+        Assert.DoesNotContain(ogg.OfType(Of Linea)(), Function(l) l.Punto1.Y = 0 AndAlso l.Punto2.Y = 0 AndAlso Math.Min(l.Punto1.X, l.Punto2.X) < 2 AndAlso Math.Max(l.Punto1.X, l.Punto2.X) > 2)
+
+        ' Freccia chiusa: i due triangoli pieni sono Superfici con la punta sugli estremi
+        q.Stile = "Freccia Chiusa"
+        Dim frecce = q.CreaOggettiElementariQuota().OfType(Of Superficie)().ToList()
+        Assert.Equal(2, frecce.Count)
+        Assert.All(frecce, Sub(s) Assert.Equal(3, s.Vertici.Count))
+        Assert.Equal({0.0, 4.0}, frecce.Select(Function(s) Math.Round(s.Vertici(0).X, 4) + Math.Round(s.Vertici(0).Y, 4)).OrderBy(Function(x) x).ToArray())
+
+        ' Estremi coincidenti: niente da esplodere
+        q.Punto2 = New Point3D(0, 0, 0)
+        Assert.Empty(q.CreaOggettiElementariQuota())
+    End Sub
+
+    <Fact>
+    Public Sub PolilineaLineareTieneIPuntiERaccordataPassaPerIPunti()
+        Dim pl As New Polilinea With {.Raccordo = "Lineare", .DSsample = 0.1F}
+        pl.AggiungiPunto(0, 0, 0) : pl.AggiungiPunto(2, 1, 0) : pl.AggiungiPunto(4, 0, 0) : pl.AggiungiPunto(6, 2, 1)
+
+        Assert.Equal(pl.Punti, pl.CampionaPerDisegno())
+        Dim segmenti = pl.GeneraFacce()
+        Assert.Equal(3, segmenti.Count)
+        Assert.All(segmenti, Sub(f) Assert.Equal(2, f.Punti3D.Length))
+
+        For Each r In {"Bezier", "Catmull"}
+            pl.Raccordo = r
+            Dim c = pl.CampionaPerDisegno()
+            Assert.True(c.Count > 3 * pl.Punti.Count, r)
+            For Each p In pl.Punti
+                Assert.True(c.Any(Function(s) Distanza(s, p) < 0.001), $"{r} non passa per ({p.X};{p.Y};{p.Z})")
+            Next
+            ' Le facce seguono la curva campionata
+            Assert.Equal(c.Count - 1, pl.GeneraFacce().Count)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SuperficieHaIlForoComeBuchiDellaFaccia()
+        Dim s As New Superficie With {.ColoreRiempimento = Color.Yellow}
+        s.AggiungiVertice(0, 0, 0) : s.AggiungiVertice(10, 0, 0) : s.AggiungiVertice(10, 10, 0) : s.AggiungiVertice(0, 10, 0)
+        s.AggiungiVerticeInt(4, 4, 0) : s.AggiungiVerticeInt(6, 4, 0) : s.AggiungiVerticeInt(5, 6, 0)
+
+        Dim f = Assert.Single(s.GeneraFacce())
+        Assert.Equal(s.Vertici, f.Punti3D)
+        Assert.Equal(Color.Yellow, f.Colore)
+        Assert.Equal(s.VerticiInt, Assert.Single(f.Buchi))
+
+        ' Un foro di meno di 3 punti non è un foro; nemmeno un VerticiInt assente (dopo Annulla)
+        s.RimuoviVerticeInt(2)
+        Assert.Null(s.GeneraFacce()(0).Buchi)
+        s.VerticiInt = Nothing
+        Assert.Null(s.GeneraFacce()(0).Buchi)
+    End Sub
+
+    <Fact>
+    Public Sub IlRiquadroDelTestoContieneIlTestoDisegnato()
+        Using bmp As New Bitmap(900, 700)
+            Using g = Graphics.FromImage(bmp)
+                g.Clear(Color.White)
+                Dim dc As New DrawContext With {.X0 = 50, .Y0 = 650, .percZoom = 2000, .Output = g}
+                Dim t As New Testo With {.Posizione = New Point3D(0, 0, 0), .Contenuto = "Primo rigo lungo" & vbCrLf & "Secondo" & vbCrLf & "Terzo",
+                                         .Interlinea = 1.5F, .Carattere = New Font("Arial", 10), .Colore = Color.Black}
+                DisegnaTesto(t, dc, False)
+
+                ' Pixel disegnati
+                Dim minX = Integer.MaxValue, maxX = -1, minY = Integer.MaxValue, maxY = -1
+                For y = 0 To bmp.Height - 1
+                    For x = 0 To bmp.Width - 1
+                        If bmp.GetPixel(x, y).R < 128 Then
+                            minX = Math.Min(minX, x) : maxX = Math.Max(maxX, x)
+                            minY = Math.Min(minY, y) : maxY = Math.Max(maxY, y)
+                        End If
+                    Next
+                Next
+                Assert.True(maxX > 0, "nessun testo disegnato")
+
+                ' Riquadro della faccia sullo schermo: deve stringere il testo (con 3 px di tolleranza)
+                Dim pts = t.GeneraFacce()(0).Punti3D.Select(Function(p) Proietta(Ruota3Dglobale(p, dc), dc)).ToList()
+                Dim rx0 = pts.Min(Function(p) p.X), rx1 = pts.Max(Function(p) p.X)
+                Dim ry0 = pts.Min(Function(p) p.Y), ry1 = pts.Max(Function(p) p.Y)
+                Dim msg = $"testo {minX}..{maxX} x {minY}..{maxY}, riquadro {rx0}..{rx1} x {ry0}..{ry1}"
+                Assert.True(minX >= rx0 - 3 AndAlso maxX <= rx1 + 3 AndAlso minY >= ry0 - 3 AndAlso maxY <= ry1 + 3, msg)
+                Assert.True(maxX - minX > 0.85 * (rx1 - rx0) AndAlso maxY - minY > 0.6 * (ry1 - ry0), msg)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LaCopiaTraslataNonCondividePuntiConLOriginale()
+        Dim pl As New Polilinea : pl.AggiungiPunto(0, 0, 0) : pl.AggiungiPunto(1, 1, 1)
+        Dim su As New Superficie : su.AggiungiVertice(0, 0, 0) : su.AggiungiVertice(1, 0, 0) : su.AggiungiVertice(0, 1, 0)
+        su.AggiungiVerticeInt(0.1, 0.1, 0) : su.AggiungiVerticeInt(0.3, 0.1, 0) : su.AggiungiVerticeInt(0.1, 0.3, 0)
+        Dim po As New Poliedro : po.AggiungiVertice(0, 0, 0) : po.AggiungiVertice(1, 0, 0) : po.AggiungiVertice(0, 1, 1) : po.AggiungiFaccia({1, 2, 3})
+        Dim oggetti As IOggettoDraw() = {
+            pl, su, po,
+            New Testo With {.Posizione = New Point3D(1, 1, 1), .Contenuto = "A"},
+            New Quota With {.Punto1 = New Point3D(0, 0, 0), .Punto2 = New Point3D(2, 0, 0)},
+            New Parallelepipedo With {.Posizione = New Point3D(1, 1, 1), .Lunghezza = 1, .Larghezza = 1, .Altezza = 1}}
+
+        For Each o In oggetti
+            Dim prima = o.GetBox3D()
+            Dim copia = o.CopiaTraslata(1, 2, 3, New HashSet(Of String), New HashSet(Of String))
+            Assert.IsType(o.GetType(), copia)
+            copia.Trasla(10, 0, 0)
+            Dim dopo = o.GetBox3D(), bc = copia.GetBox3D()
+            Dim nome = o.GetType().Name
+            Assert.True(prima.Min.X = dopo.Min.X AndAlso prima.Max.Y = dopo.Max.Y, nome & ": l'originale si è mosso")
+            Assert.Equal(prima.Min.X + 11, bc.Min.X, 4)
+            Assert.Equal(prima.Max.Y + 2, bc.Max.Y, 4)
+            Assert.Equal(prima.Max.Z + 3, bc.Max.Z, 4)
+        Next
+        ' Anche il foro della superficie segue la copia, non l'originale
+        Dim suCopia = CType(su.CopiaTraslata(0, 0, 5, Nothing, Nothing), Superficie)
+        Assert.Equal(5, suCopia.GeneraFacce()(0).Buchi(0)(0).Z, 4)
+        Assert.Equal(0, su.VerticiInt(0).Z, 4)
+    End Sub
+End Class
