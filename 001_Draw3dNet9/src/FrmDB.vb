@@ -350,7 +350,7 @@ Public Class FrmDB
         .ScrollBars = ScrollBars.Both,
         .AllowUserToResizeColumns = True,
         .AllowUserToResizeRows = True,
-        .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells,
+        .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None,
         .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
     }
         ' All three handlers are attached to every grid, child grids included. The shared handlers
@@ -362,6 +362,9 @@ Public Class FrmDB
         ' The lambda drops the event arguments. NascondiColonne works on the first grid of the
         ' selected tab, not on the grid that finished binding.
         AddHandler dgv.DataBindingComplete, Sub() DataGridView_DataBindingComplete()
+        ' Columns are fitted to the displayed cells once each binding is complete: under Mono a grid
+        ' whose AutoSizeColumnsMode is set fails while binding rows.
+        AddHandler dgv.DataBindingComplete, Sub() dgv.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
         Return dgv
     End Function
     Private Sub DataGridView_DataBindingComplete()
@@ -462,6 +465,8 @@ Public Class FrmDB
         If TypeOf ctrl Is DataGridView Then
             Return CType(ctrl, DataGridView)
         End If
+        ' Under Mono a SplitContainer lists Panel2 before Panel1; the parent grid is in Panel1.
+        If TypeOf ctrl Is SplitContainer Then Return TrovaDataGridRicorsivo(CType(ctrl, SplitContainer).Panel1)
         For Each child As Control In ctrl.Controls
             Dim found As DataGridView = TrovaDataGridRicorsivo(child)
             If found IsNot Nothing Then

@@ -10,6 +10,7 @@ Public Class AvvioTests
         ' una finestra lasciata da altre prove non rifarebbe l'avvio: si parte da una nuova, con una
         ' scheda comandi nuova (quella vecchia è chiusa con la sua finestra)
         Global.Draw3d_Net9.My.MyProject.Forms.FrmDraw = Nothing
+        Global.Draw3d_Net9.My.MyProject.Forms.SplashScreen1 = Nothing ' usato come finestra Info: timer spento
         ModDraw3D.CardCmd = New CardComandi
         Dim visto As Object = Nothing
         Dim timer As New Timer With {.Interval = 500}
