@@ -543,7 +543,7 @@ Partial Public Class FrmDraw
 #Region "Area di disegno (PictureBoxOverlay)"
     Private Sub PictureBoxOverlay_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBoxOverlay.MouseDown
         If e.Button = MouseButtons.Left Then
-            ' senza comando in corso il click sinistro avvia il trascinamento (rotazione vista)
+            ' senza comando in corso il click sinistro avvia il trascinamento (pan; con Shift o Ctrl rotazione vista)
             MouseClickSX(e.X, e.Y, PictureBoxOverlay, TSpercZoom, DCglobale)
         ElseIf e.Button = MouseButtons.Right Then
             MouseClickDX(DCglobale)

@@ -90,6 +90,7 @@ Partial Public Class FrmDraw
                 .angRotX = 300
                 .angRotY = 0
                 .angRotZ = 30
+                .RichText = RichTextComandi
             End With
 
             My.Settings.LuceAttiva = False

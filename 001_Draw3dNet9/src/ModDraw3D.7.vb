@@ -8,7 +8,7 @@ Partial Module ModDraw3D
 	''' <summary>
 	''' Runs on every mouse move. Builds the cursor point from object snap, ortho or grid, shows
 	''' live coordinates and updates the preview points of the active command. With no command
-	''' active, a drag rotates the view.
+	''' active, a drag pans the view, and a Shift or Ctrl drag rotates it.
 	''' </summary>
 	Public Sub MouseSposta(X As Single, Y As Single, pic As PictureBox, dc As DrawContext, Optional scriviCoord As Boolean = False)
 

@@ -65,6 +65,7 @@ Partial Public Module ModD3d25
             Case TypeOf f Is Cerchio : Return DirectCast(f, Cerchio).Centro
             Case TypeOf f Is Arco : Return DirectCast(f, Arco).PuntoInizio
             Case TypeOf f Is Testo : Return DirectCast(f, Testo).Posizione
+            Case TypeOf f Is Immagine : Return DirectCast(f, Immagine).Posizione
             Case TypeOf f Is Cubo : Return DirectCast(f, Cubo).Posizione
             Case TypeOf f Is Sfera : Return DirectCast(f, Sfera).Centro
             Case TypeOf f Is Cilindro : Return DirectCast(f, Cilindro).Punto1
@@ -76,8 +77,7 @@ Partial Public Module ModD3d25
                 If pd.Vertici IsNot Nothing AndAlso pd.Vertici.Count > 0 Then Return pd.Vertici(0)
             Case TypeOf f Is OggettoComposto : Return DirectCast(f, OggettoComposto).Centro
         End Select
-        ' This is reached for Immagine, for other unlisted types, for empty point lists and for a
-        ' Curva with no Ancora.
+        ' This is reached for unlisted types, for empty point lists and for a Curva with no Ancora.
         Return Nothing
     End Function
 

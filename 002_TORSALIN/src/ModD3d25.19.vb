@@ -1287,7 +1287,7 @@ Partial Public Module ModD3d25
     ''' (cx, cy) (il centro dell'area se non dato), tenendo fermo sullo schermo il punto del modello
     ''' sotto il perno.
     ''' ruotaZ True: rotazione attorno all'asse Z, dell'angolo descritto dal mouse attorno al perno.
-    ''' ruotaZ False: rotazione libera, X col movimento verticale e Z con quello orizzontale.
+    ''' ruotaZ False: pan, il disegno segue il mouse (X0/Y0) senza cambiare gli angoli.
     ''' </summary>
     Public Sub RuotaSistema(X As Single, Y As Single, cx As Single?, cy As Single?, dc As DrawContext, Optional ruotaZ As Boolean = True)
         If dc Is Nothing Then Exit Sub
@@ -1312,11 +1312,11 @@ Partial Public Module ModD3d25
                 dc.angRotZ = NormalizzaAngolo(dc.angRotZ + CSng(d) * ROT_SENS_Z)
             End If
         Else
-            dc.angRotZ = NormalizzaAngolo(dc.angRotZ + (X - x0) * ROT_SENS_XY)
-            dc.angRotX = NormalizzaAngolo(dc.angRotX + (Y - y0) * ROT_SENS_XY)
+            ' Pan: gli angoli restano e il punto sotto il perno segue il mouse
+            px += X - x0 : py += Y - y0
         End If
 
-        ' Il punto sotto il perno resta dov'era
+        ' Il punto sotto il perno resta sul perno (spostato dal pan)
         Dim P2 As PointF = Proietta(Ruota3Dglobale(P, dc), dc)
         dc.X0 += px - P2.X
         dc.Y0 += py - P2.Y

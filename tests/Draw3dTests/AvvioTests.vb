@@ -5,8 +5,9 @@ Imports Draw3d_Net9
 Public Class AvvioTests
 
     ''' <summary>Avvia il programma come fa Main; a finestra aperta (splash chiuso) legge ciò che serve e la chiude.</summary>
-    Private Shared Function Avvia(argomenti As String(), leggi As Func(Of FrmDraw, Object)) As Object
+    Private Shared Function Avvia(argomenti As String(), leggi As Func(Of FrmDraw, Object), Optional primoAvvio As Boolean = False) As Object
         ImpostazioniDiProva()
+        Global.Draw3d_Net9.My.MySettings.Default.PrimoAvvio = primoAvvio
         ' una finestra lasciata da altre prove non rifarebbe l'avvio: si parte da una nuova, con una
         ' scheda comandi nuova (quella vecchia è chiusa con la sua finestra)
         Global.Draw3d_Net9.My.MyProject.Forms.FrmDraw = Nothing
@@ -79,5 +80,19 @@ Public Class AvvioTests
         Assert.Equal(percorso, v(0))
         Assert.Equal(1, v(1))
         Assert.Contains(percorso, CStr(v(2)))
+    End Sub
+
+    <Fact>
+    Public Sub AlPrimoAvvioLoStoricoSottoIlDisegnoScriveIComandi()
+        TORSALIN.ModD3d25.DCglobale.RichText = Nothing   ' come all'avvio, senza lo storico di altre prove
+        Dim storico = CStr(Avvia(New String() {},
+            Function(f)
+                f.TxtComando.Text = "?"
+                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                    Invoke(f.TxtComando, {New KeyPressEventArgs(ChrW(13))})
+                Return f.RichTextComandi.Text
+            End Function, primoAvvio:=True))
+
+        Assert.Contains("Comandi disponibili:", storico)
     End Sub
 End Class

@@ -274,6 +274,25 @@ Public Class DialoghiBTests
     End Sub
 
     <Fact>
+    Public Sub UnOggettoCompostoConUnImmagineSiApreSiVedeERegistraLeModifiche()
+        Finestra()
+        Dim c As New Cubo With {.Lato = 2}
+        Dim i As New Immagine With {.Posizione = New Point3D(3, 0, 0), .Larghezza = 2, .Altezza = 1}
+        Cubi.Add(c) : Immagini.Add(i)
+        Dim oc As New OggettoComposto With {.Descrizione = "con immagine"}
+        oc.Figli.AddRange({c, i})
+        OggettiComposti.Add(oc)
+        DB_AggiungiOggetto(oc)
+        Scheda(Of FrmOggettoComposto)(Sub() ApriSchedaOggetto("OggettoComposto", "Modifica", oc.ID),
+            Sub(f)
+                Anteprima(f.PicOggetto).Dispose()
+                f.TxtDescr.Text = "modificato"
+                f.BtnRegistra.PerformClick()
+            End Sub)
+        Assert.Equal("modificato", DB_LeggiOggettoComposto(oc.ID).Descrizione)
+    End Sub
+
+    <Fact>
     Public Sub UnProgettoImportatoDiventaUnOggettoCompostoDelleSueLinee()
         ImpostazioniDiProva()
         Dim altro = NuovoProgetto()

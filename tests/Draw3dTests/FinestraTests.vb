@@ -232,4 +232,17 @@ Public Class FinestraTests
         Assert.Equal("Sposta", ComandoDisegno.Descr)
         Assert.Equal("", ModDraw3D.CardCmd.TxtX1.Text)
     End Sub
+
+    <Fact>
+    Public Sub UnTrascinamentoSenzaComandoSpostaIlDisegnoColMouseELasciaGliAngoli()
+        Dim x0 = DCglobale.X0, y0 = DCglobale.Y0
+        Dim angoli = (DCglobale.angRotX, DCglobale.angRotY, DCglobale.angRotZ)
+        Evento(f.PictureBoxOverlay, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 130, 80, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 130, 80, 0))
+
+        Assert.Equal(x0 + 30, DCglobale.X0, 2)
+        Assert.Equal(y0 - 20, DCglobale.Y0, 2)
+        Assert.Equal(angoli, (DCglobale.angRotX, DCglobale.angRotY, DCglobale.angRotZ))
+    End Sub
 End Class
