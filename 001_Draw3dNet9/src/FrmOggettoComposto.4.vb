@@ -57,6 +57,8 @@ Partial Public Class FrmOggettoComposto
             DB_ModificaCerchio(CType(o, Cerchio), Nothing)
         ElseIf TypeOf o Is Arco Then
             DB_ModificaArco(CType(o, Arco), Nothing)
+        ElseIf TypeOf o Is Immagine Then
+            DB_ModificaImmagine(CType(o, Immagine), Nothing)
         ElseIf TypeOf o Is Cubo Then
             DB_ModificaCubo(CType(o, Cubo), Nothing)
         ElseIf TypeOf o Is Sfera Then

@@ -290,6 +290,7 @@ Public Class DialoghiBTests
                 f.BtnRegistra.PerformClick()
             End Sub)
         Assert.Equal("modificato", DB_LeggiOggettoComposto(oc.ID).Descrizione)
+        Assert.Equal(oc.ID, DB_LeggiImmagine(i.ID).IdOggettoPadre)
     End Sub
 
     <Fact>
