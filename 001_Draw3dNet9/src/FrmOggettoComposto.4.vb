@@ -59,6 +59,10 @@ Partial Public Class FrmOggettoComposto
             DB_ModificaArco(CType(o, Arco), Nothing)
         ElseIf TypeOf o Is Immagine Then
             DB_ModificaImmagine(CType(o, Immagine), Nothing)
+        ElseIf TypeOf o Is Testo Then
+            DB_ModificaTesto(CType(o, Testo), Nothing)
+        ElseIf TypeOf o Is Quota Then
+            DB_ModificaQuota(CType(o, Quota), Nothing)
         ElseIf TypeOf o Is Cubo Then
             DB_ModificaCubo(CType(o, Cubo), Nothing)
         ElseIf TypeOf o Is Sfera Then
