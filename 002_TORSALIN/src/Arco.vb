@@ -282,13 +282,13 @@ Public Class Arco
             ' off by the chord.
             ptsCampitura = ptsCampitura.Concat(p3).ToArray
             ' Transparent border with zero width: the outline comes only from the second face.
-            OutF.Add(New Faccia3D(ptsCampitura) With {.Colore = ColoreRifObj, .Campitura = Campitura, .fileImmagine = Immagine, .ColBordo = Color.Transparent, .TipoTratteggio = "", .Spessore = 0, .OggettoOrigine = Me, .IdOggetto = ID})
+            OutF.Add(New Faccia3D(ptsCampitura) With {.Colore = ColoreRifObj, .Campitura = Campitura, .fileImmagine = Immagine, .ColBordo = Color.Transparent, .TipoTratteggio = "", .Spessore = 0, .mostraNascoste = True, .OggettoOrigine = Me, .IdOggetto = ID})
         End If
 
         'FACCIA: LINEE
         Dim ptsLinee As Point3D() = p3
         ' The outline face is the open arc polyline with no fill.
-        OutF.Add(New Faccia3D(ptsLinee) With {.Colore = Color.Transparent, .Campitura = "Trasparente", .fileImmagine = "", .ColBordo = ColoreLinea, .TipoTratteggio = TipoLinea, .Spessore = SpessoreLinea, .OggettoOrigine = Me, .IdOggetto = ID})
+        OutF.Add(New Faccia3D(ptsLinee) With {.Colore = Color.Transparent, .Campitura = "Trasparente", .fileImmagine = "", .ColBordo = ColoreLinea, .TipoTratteggio = TipoLinea, .Spessore = SpessoreLinea, .mostraNascoste = True, .OggettoOrigine = Me, .IdOggetto = ID})
         Return OutF
     End Function
     ''' <summary>

@@ -122,9 +122,10 @@ Public Class Cerchio
         If MostraIntersez AndAlso np < 30 AndAlso OggettiSelezionati.Contains(Me) Then np = 30
 
         Dim ptsP3 As Point3D() = Perimetro3D(np)
-        ' A single face carries both fill and border, unlike Arco, which splits them.
+        ' A single face carries both fill and border, unlike Arco, which splits them. A flat disc is
+        ' seen from both sides, so the face is kept whichever way it turns (mostraNascoste).
         Dim NewFaccia = New Faccia3D(ptsP3) With {.Colore = ColoreRifObj, .Campitura = Campitura, .fileImmagine = Immagine, .ColBordo = ColoreLinea,
-                                        .TipoTratteggio = TipoLinea, .Spessore = SpessoreLinea, .OggettoOrigine = Me, .IdOggetto = ID}
+                                        .TipoTratteggio = TipoLinea, .Spessore = SpessoreLinea, .mostraNascoste = True, .OggettoOrigine = Me, .IdOggetto = ID}
         'Non genera la faccia interna che verrà fuori dalla differenza di insiemi nel rendering
         OutF.Add(NewFaccia)
         Return OutF

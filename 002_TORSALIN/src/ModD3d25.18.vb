@@ -34,12 +34,13 @@ Partial Public Module ModD3d25
     End Function
 
     ''' <summary>
-    ''' Normale della faccia col metodo di Newell, normalizzata (vettore nullo per punti allineati o
-    ''' meno di tre punti). Il verso segue la regola della mano destra: punti antiorari visti dal
-    ''' lato della normale.
+    ''' Normale della faccia col metodo di Newell, normalizzata (vettore nullo per punti allineati).
+    ''' Il verso segue la regola della mano destra: punti antiorari visti dal lato della normale.
+    ''' Un segmento (meno di tre punti) non ha piano: la sua normale è l'asse (0,0,1), che
+    ''' ProiettaFacce gira verso l'osservatore per le linee.
     ''' </summary>
     Public Function CalcolaNormale(pts() As Point3D) As Vector3D
-        If pts Is Nothing OrElse pts.Length < 3 Then Return New Vector3D(0, 0, 0)
+        If pts Is Nothing OrElse pts.Length < 3 Then Return New Vector3D(0, 0, 1)
         Dim nx As Double = 0, ny As Double = 0, nz As Double = 0
         For i As Integer = 0 To pts.Length - 1
             Dim c As Point3D = pts(i)

@@ -81,7 +81,8 @@ Partial Public Module ModD3d25
 
             For Each seg In segLoop
                 ' Segments shorter than 0.00001 are skipped here and in every drawing pass below,
-                ' so degenerate segments add no points and no labels.
+                ' so degenerate segments add no points and no labels; a crossing of two 1D objects
+                ' gets only its small circle.
                 If Distanza(seg.A, seg.B) < 0.00001F Then Continue For
                 puntiLoop.Add(seg.A)
                 puntiLoop.Add(seg.B)
@@ -142,6 +143,11 @@ Partial Public Module ModD3d25
             Using penInterSez As New Pen(ScurisciColore(colorOgg, 0.35), spessoreOgg)
 
                 For Each seg In segLoop
+                    ' L'incrocio di due oggetti 1D è un punto: lo segna un cerchietto
+                    If seg.IsDegenerato Then
+                        Dim pI As PointF = Proietta(Ruota3Dglobale(seg.A, dc), dc)
+                        dc.Output.DrawEllipse(penInterSez, pI.X - 3 * raggioCerchio, pI.Y - 3 * raggioCerchio, 6 * raggioCerchio, 6 * raggioCerchio)
+                    End If
                     If Distanza(seg.A, seg.B) < 0.00001F Then Continue For
                     ' Punti intersezione
                     Dim pt1W As PointF = Proietta(Ruota3Dglobale(seg.A, dc), dc)

@@ -741,6 +741,17 @@ Public Module ModIntersect
                         End If
                     End If
 
+                ElseIf IsObj1D(objA) AndAlso IsObj1D(objB) Then
+                    ' --- Caso 1D vs 1D: ogni incrocio è un punto (segmento degenere, A = B) ---
+                    For Each sA In GetSegmentiOggetto1D(objA)
+                        For Each sB In GetSegmentiOggetto1D(objB)
+                            Dim tA As Single, P As Point3D = Nothing
+                            If ModEstendiTaglia.IntersectSegmentWithSegment3D(sA.A, sA.B, sB.A, sB.B, tA, P) AndAlso seen.Add(KeyUndirectedPts(P, P, DEC_KEY)) Then
+                                SegmentiIntersezione.Add(New SegmentoIntersezione With {.A = P, .B = P, .ObjA = objA, .ObjB = objB, .IsDegenerato = True, .idxEdgeA = -1, .idxEdgeB = -1})
+                            End If
+                        Next
+                    Next
+
                 ElseIf facceA IsNot Nothing AndAlso facceA.Count > 0 AndAlso facceB IsNot Nothing AndAlso facceB.Count > 0 Then
                     ' --- Caso 2D vs 2D: intersezione faccia-faccia ---
                     For Each fA As Faccia3D In facceA

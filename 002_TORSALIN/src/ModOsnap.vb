@@ -75,6 +75,8 @@ Public Module ModOsnap
 
         For Each f In FacceVisibili
             If f Is Nothing OrElse f.Punti3D Is Nothing OrElse f.Punti3D.Length = 0 Then Continue For
+            ' I punti del contorno di cerchi e archi non sono estremi: l'arco dà i suoi qui sotto
+            If TypeOf f.OggettoOrigine Is Cerchio OrElse TypeOf f.OggettoOrigine Is Arco Then Continue For
             Dim n = f.Punti3D.Length
             For i As Integer = 0 To n - 1
                 prova(f.Punti3D(i), TipoOsnap.InizioFine)
@@ -82,6 +84,11 @@ Public Module ModOsnap
                     prova(0.5 * (f.Punti3D(i) + f.Punti3D((i + 1) Mod n)), TipoOsnap.Medio)
                 End If
             Next
+        Next
+
+        For Each a In OggettiPerSnapCorrenti.OfType(Of Arco)()
+            Dim sa = a.SnapPreferitoNelSettore(x, y, osnapEnabled)
+            If sa.Trovato Then prova(sa.P, sa.Tipo)
         Next
 
         If osnapEnabled.Contains(TipoOsnap.Centro) Then
@@ -95,6 +102,23 @@ Public Module ModOsnap
             For Each s In ModIntersect.SegmentiIntersezione
                 prova(s.A, TipoOsnap.Intersezione)
                 prova(s.B, TipoOsnap.Intersezione)
+            Next
+
+            ' Incroci nello spazio tra i lati di oggetti diversi che passano vicino al cursore
+            Dim lati As New List(Of (A As Point3D, B As Point3D, O As IOggettoDraw))
+            For Each f In FacceVisibili
+                If f Is Nothing OrElse f.Punti3D Is Nothing OrElse f.Punti3D.Length < 2 Then Continue For
+                Dim n = f.Punti3D.Length
+                For i As Integer = 0 To If(IsFacciaAperta(f), n - 2, n - 1)
+                    Dim a = f.Punti3D(i), b = f.Punti3D((i + 1) Mod n)
+                    If DistanzaPuntoSegmento(mouse, Proietta(Ruota3Dglobale(a, DCglobale), DCglobale), Proietta(Ruota3Dglobale(b, DCglobale), DCglobale)) <= SnapRadiusPx Then lati.Add((a, b, f.OggettoOrigine))
+                Next
+            Next
+            For i As Integer = 0 To lati.Count - 2
+                For j As Integer = i + 1 To lati.Count - 1
+                    Dim t As Single, p As Point3D = Nothing
+                    If lati(i).O IsNot lati(j).O AndAlso IntersectSegmentWithSegment3D(lati(i).A, lati(i).B, lati(j).A, lati(j).B, t, p) Then prova(p, TipoOsnap.Intersezione)
+                Next
             Next
         End If
 

@@ -105,6 +105,7 @@ Public Class Polilinea
                 .Spessore = Me.Spessore,
                 .TipoTratteggio = Me.TipoTratteggio,
                 .ZOrder = Me.ZOrder,
+                .mostraNascoste = True,
                 .OggettoOrigine = Me,
                 .IdOggetto = Me.ID
             })

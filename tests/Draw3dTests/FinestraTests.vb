@@ -58,6 +58,32 @@ Public Class FinestraTests
         Scrivi("15;15;0")
     End Sub
 
+    ''' <summary>Muove il mouse sul punto del disegno (spostato di d pixel) e fa clic sinistro.</summary>
+    Private Sub Clic(x As Double, y As Double, z As Double, Optional d As Integer = 0)
+        Dim p = DCglobale.WorldToScreen(New Point3D(x, y, z))
+        Dim px = CInt(Math.Round(p.X)) + d, py = CInt(Math.Round(p.Y)) - d
+        Evento(f.PictureBoxOverlay, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, px, py, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, px, py, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, px, py, 0))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Una linea dal pulsante, coi due punti scritti.</summary>
+    Private Function Linea(p1 As String, p2 As String) As Linea
+        f.TSlinea.PerformClick()
+        Scrivi(p1)
+        Scrivi(p2)
+        ModDraw3D.CancellaComando()
+        Return Linee.Last()
+    End Function
+
+    ''' <summary>Tutto il disegno nella finestra e le facce visibili ricalcolate dal disegno.</summary>
+    Private Sub ZoomTutto()
+        f.TSzoomTutto.PerformClick()
+        ModDraw3D.refreshDraw()
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>Un cubo di lato 10 nell'origine, già nel progetto.</summary>
     Private Shared Function AggiungiCubo() As Cubo
         Dim c As New Cubo With {.Lato = 10}
@@ -79,6 +105,88 @@ Public Class FinestraTests
         Assert.Equal(1, c.Posizione.X, 4)
         Assert.Equal(10, DB_LeggiCubo(c.ID).Lato, 4)
         Assert.Equal("", ComandoDisegno.Descr)
+    End Sub
+
+    <Fact>
+    Public Sub LineePolilineeCerchiEArchiScrittiSiVedonoNellaVistaPredefinitaEDallAlto()
+        Linea("0;0;0", "10;0;0")
+        f.TSpolilinea.PerformClick() : Scrivi("0;5;0") : Scrivi("5;8;0") : Scrivi("10;5;0") : ModDraw3D.CancellaComando()
+        f.TScerchio.PerformClick() : Scrivi("20;0;0") : Scrivi("3")
+        f.TSarco.PerformClick() : Scrivi("30;0;0") : Scrivi("33;0;0") : Scrivi("30;3;0")
+        Try
+            For Each vista In {f.SWToolStripMenuItem, f.AltoToolStripMenuItem}
+                vista.PerformClick()
+                ZoomTutto()
+                For Each o As IOggettoDraw In {Linee(0), Polilinee(0), Cerchi(0), Archi(0)}
+                    Assert.Contains(FacceVisibili, Function(x) x.OggettoOrigine Is o)
+                Next
+            Next
+        Finally
+            f.TShome.PerformClick()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GliSnapMettonoLInizioDellaLineaSuEstremoMedioCentroEIncrocio()
+        Linea("0;0;0", "10;0;0")
+        Linea("3;-4;0", "6;8;0")                    ' incrocia la prima in (4;0;0)
+        f.TScerchio.PerformClick() : Scrivi("20;0;0") : Scrivi("5")
+        Linea("12;2;0", "28;2;0")                   ' attraversa il cerchio
+        ZoomTutto()
+        For Each b In {f.TSosnapEnd, f.TSosnapMid, f.TSosnapCenter, f.TSosnapInters}
+            If Not b.Checked Then b.PerformClick()
+        Next
+
+        Dim inizio = Function(x As Double, y As Double) As Point3D
+                         f.TSlinea.PerformClick()
+                         Clic(x, y, 0, 3)           ' 3 pixel accanto al punto
+                         Scrivi("50;50;0")
+                         ModDraw3D.CancellaComando()
+                         Return Linee.Last().Punto1
+                     End Function
+        For Each atteso In {New Point3D(10, 0, 0), New Point3D(5, 0, 0), New Point3D(20, 0, 0), New Point3D(4, 0, 0)}
+            Dim p = inizio(atteso.X, atteso.Y)
+            Assert.True(DoubNear(atteso, p), $"atteso {atteso.X};{atteso.Y}, trovato {p.X};{p.Y};{p.Z}")
+        Next
+        ' l'incrocio col contorno del cerchio così com'è disegnato
+        Dim q = inizio(20 + Math.Sqrt(21), 2)
+        Assert.Equal(2, q.Y, 6)
+        Assert.Equal(5, Distanza(q, Cerchi(0).Centro), 1)
+    End Sub
+
+    <Fact>
+    Public Sub EstendiETagliaPortanoLEstremoDellaLineaSulBordoEIlFileLoRegistra()
+        Dim a = Linea("0;0;0", "5;0;0")
+        Linea("10;-5;0", "10;5;0")
+        Linea("8;-5;0", "8;5;0")
+        ZoomTutto()
+        f.TSestendi.PerformClick()
+        Clic(9, 2, 0) : Clic(11, 6, 0)              ' il bordo in x = 10
+        ClicDestro()
+        Clic(4, -1, 0) : Clic(6, 1, 0)              ' finestra sull'estremo da allungare
+        Assert.Equal(10, a.Punto2.X, 4)
+        Assert.Equal(10, DB_LeggiLinea(a.ID).Punto2.X, 4)
+
+        ModDraw3D.CancellaComando()
+        f.TStaglia.PerformClick()
+        Clic(7, 2, 0) : Clic(8.5, 6, 0)             ' il bordo in x = 8
+        ClicDestro()
+        Clic(8.8, -1, 0) : Clic(9.6, 1, 0)          ' finestra sul tratto da togliere
+        Assert.Equal(8, a.Punto2.X, 4)
+        Assert.Equal(8, DB_LeggiLinea(a.ID).Punto2.X, 4)
+        Assert.Equal(0, DB_LeggiLinea(a.ID).Punto1.X, 4)
+    End Sub
+
+    <Fact>
+    Public Sub MostraIntersezioniTrovaLIncrocioDiDueLinee()
+        Linea("0;0;0", "10;0;0")
+        Linea("3;-4;0", "6;8;0")
+        ZoomTutto()
+        f.TSshowInters.PerformClick()
+        Clic(-1, -5, 0) : Clic(11, 9, 0)
+
+        Dim s = Assert.Single(ModIntersect.SegmentiIntersezione)
+        Assert.True(DoubNear(New Point3D(4, 0, 0), s.A))
     End Sub
 
     <Fact>

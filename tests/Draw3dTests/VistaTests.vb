@@ -63,4 +63,30 @@ Public Class VistaTests
             FacceVisibili = New List(Of Faccia3D)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub OsnapIncrocioSoloDoveDueLineeSiToccanoNelloSpazio()
+        Dim salvaDC = DCglobale
+        Try
+            DCglobale = Contesto()
+            DCglobale.percZoom = 10
+            Dim a As New Linea With {.ID = 1, .Punto1 = New Point3D(0, 0, 0), .Punto2 = New Point3D(10, 0, 0)}
+            Dim b As New Linea With {.ID = 2, .Punto1 = New Point3D(4, -4, 0), .Punto2 = New Point3D(4, 8, 0)}
+            ' 5 sopra la prima: dall'alto la incrocia in (7;0) solo sullo schermo
+            Dim c As New Linea With {.ID = 3, .Punto1 = New Point3D(7, -4, 5), .Punto2 = New Point3D(7, 8, 5)}
+            FacceVisibili = {a, b, c}.SelectMany(Function(l) l.GeneraFacce()).ToList()
+            ModOsnap.SetOsnapEnabled(False, False, False, True)
+
+            Dim p = DCglobale.WorldToScreen(New Point3D(4, 0, 0))
+            Dim r = ModOsnap.TrovaPuntoOsnap(p.X + 3, p.Y - 2)
+            Assert.Equal(ModOsnap.TipoOsnap.Intersezione, r.Tipo)
+            Assert.True(DoubNear(New Point3D(4, 0, 0), r.Punto3D))
+
+            p = DCglobale.WorldToScreen(New Point3D(7, 0, 0))
+            Assert.False(ModOsnap.TrovaPuntoOsnap(p.X + 3, p.Y - 2).Ok)
+        Finally
+            DCglobale = salvaDC
+            FacceVisibili = New List(Of Faccia3D)
+        End Try
+    End Sub
 End Class
