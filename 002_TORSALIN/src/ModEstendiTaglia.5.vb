@@ -222,10 +222,11 @@ Partial Public Module ModEstendiTaglia
             Select Case True
                 ' --- Caso 1) target 1D
                 Case IsObj1D(trg)
-                    ' For a 1D target every preview entry is applied to its own cluster. Only
-                    ' Linea, Polilinea and Arco clusters are handled, and others are skipped.
+                    ' For a 1D target only its own preview entries are applied, so another 1D
+                    ' object in the window does not cut it twice. Only Linea, Polilinea and Arco
+                    ' clusters are handled, and others are skipped.
                     For Each entry In ObjPreview
-                        If entry.Cluster Is Nothing Then Continue For
+                        If entry.Cluster Is Nothing OrElse entry.Cluster IsNot trg Then Continue For
 
                         Select Case True
                             Case TypeOf entry.Cluster Is Linea

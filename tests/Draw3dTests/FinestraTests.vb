@@ -133,25 +133,31 @@ Public Class FinestraTests
         f.TScerchio.PerformClick() : Scrivi("20;0;0") : Scrivi("5")
         Linea("12;2;0", "28;2;0")                   ' attraversa il cerchio
         ZoomTutto()
-        For Each b In {f.TSosnapEnd, f.TSosnapMid, f.TSosnapCenter, f.TSosnapInters}
-            If Not b.Checked Then b.PerformClick()
+        Dim snap = {f.TSosnapEnd, f.TSosnapMid, f.TSosnapCenter, f.TSosnapInters}
+        For Each b In snap.Where(Function(x) Not x.Checked)
+            b.PerformClick()
         Next
-
-        Dim inizio = Function(x As Double, y As Double) As Point3D
-                         f.TSlinea.PerformClick()
-                         Clic(x, y, 0, 3)           ' 3 pixel accanto al punto
-                         Scrivi("50;50;0")
-                         ModDraw3D.CancellaComando()
-                         Return Linee.Last().Punto1
-                     End Function
-        For Each atteso In {New Point3D(10, 0, 0), New Point3D(5, 0, 0), New Point3D(20, 0, 0), New Point3D(4, 0, 0)}
-            Dim p = inizio(atteso.X, atteso.Y)
-            Assert.True(DoubNear(atteso, p), $"atteso {atteso.X};{atteso.Y}, trovato {p.X};{p.Y};{p.Z}")
-        Next
-        ' l'incrocio col contorno del cerchio così com'è disegnato
-        Dim q = inizio(20 + Math.Sqrt(21), 2)
-        Assert.Equal(2, q.Y, 6)
-        Assert.Equal(5, Distanza(q, Cerchi(0).Centro), 1)
+        Try
+            Dim inizio = Function(x As Double, y As Double) As Point3D
+                             f.TSlinea.PerformClick()
+                             Clic(x, y, 0, 3)       ' 3 pixel accanto al punto
+                             Scrivi("50;50;0")
+                             ModDraw3D.CancellaComando()
+                             Return Linee.Last().Punto1
+                         End Function
+            For Each atteso In {New Point3D(10, 0, 0), New Point3D(5, 0, 0), New Point3D(20, 0, 0), New Point3D(4, 0, 0)}
+                Dim p = inizio(atteso.X, atteso.Y)
+                Assert.True(DoubNear(atteso, p), $"atteso {atteso.X};{atteso.Y}, trovato {p.X};{p.Y};{p.Z}")
+            Next
+            ' l'incrocio col contorno del cerchio così com'è disegnato
+            Dim q = inizio(20 + Math.Sqrt(21), 2)
+            Assert.Equal(2, q.Y, 6)
+            Assert.Equal(5, Distanza(q, Cerchi(0).Centro), 1)
+        Finally
+            For Each b In snap
+                b.PerformClick()
+            Next
+        End Try
     End Sub
 
     <Fact>
@@ -159,22 +165,29 @@ Public Class FinestraTests
         Dim a = Linea("0;0;0", "5;0;0")
         Linea("10;-5;0", "10;5;0")
         Linea("8;-5;0", "8;5;0")
-        ZoomTutto()
-        f.TSestendi.PerformClick()
-        Clic(9, 2, 0) : Clic(11, 6, 0)              ' il bordo in x = 10
-        ClicDestro()
-        Clic(4, -1, 0) : Clic(6, 1, 0)              ' finestra sull'estremo da allungare
-        Assert.Equal(10, a.Punto2.X, 4)
-        Assert.Equal(10, DB_LeggiLinea(a.ID).Punto2.X, 4)
+        Linea("8,7;-3;0", "12;3;0")                 ' un'altra linea nella finestra del taglio
+        f.AltoToolStripMenuItem.PerformClick()
+        Try
+            ZoomTutto()
+            f.TSestendi.PerformClick()
+            Clic(9, 2, 0) : Clic(11, 6, 0)          ' il bordo in x = 10
+            ClicDestro()
+            Clic(4, -1, 0) : Clic(6, 1, 0)          ' finestra sull'estremo da allungare
+            Assert.Equal(10, a.Punto2.X, 4)
+            Assert.Equal(10, DB_LeggiLinea(a.ID).Punto2.X, 4)
 
-        ModDraw3D.CancellaComando()
-        f.TStaglia.PerformClick()
-        Clic(7, 2, 0) : Clic(8.5, 6, 0)             ' il bordo in x = 8
-        ClicDestro()
-        Clic(8.8, -1, 0) : Clic(9.6, 1, 0)          ' finestra sul tratto da togliere
-        Assert.Equal(8, a.Punto2.X, 4)
-        Assert.Equal(8, DB_LeggiLinea(a.ID).Punto2.X, 4)
-        Assert.Equal(0, DB_LeggiLinea(a.ID).Punto1.X, 4)
+            ModDraw3D.CancellaComando()
+            f.TStaglia.PerformClick()
+            Clic(7, 2, 0) : Clic(8.5, 6, 0)         ' il bordo in x = 8
+            ClicDestro()
+            Clic(8.8, -1, 0) : Clic(9.6, 1, 0)      ' finestra sul tratto da togliere
+            Assert.Equal(8, a.Punto2.X, 4)
+            Assert.Equal(8, DB_LeggiLinea(a.ID).Punto2.X, 4)
+            Assert.Equal(0, DB_LeggiLinea(a.ID).Punto1.X, 4)
+            Assert.Equal(4, Linee.Count)
+        Finally
+            f.TShome.PerformClick()
+        End Try
     End Sub
 
     <Fact>
