@@ -71,13 +71,7 @@ Partial Public Module ModD3d25
                 i.Posizione.Y += dy
                 i.Posizione.Z += dz
             Case TypeOf o Is Quota
-                Dim q As Quota = CType(o, Quota)
-                q.Punto1.X += dx
-                q.Punto1.Y += dy
-                q.Punto1.Z += dz
-                q.Punto2.X += dx
-                q.Punto2.Y += dy
-                q.Punto2.Z += dz
+                o.Trasla(dx, dy, dz)
             Case TypeOf o Is Arco
                 Dim a As Arco = CType(o, Arco)
                 a.Centro.X += dx

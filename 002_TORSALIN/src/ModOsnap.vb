@@ -111,7 +111,7 @@ Public Module ModOsnap
                 Dim n = f.Punti3D.Length
                 For i As Integer = 0 To If(IsFacciaAperta(f), n - 2, n - 1)
                     Dim a = f.Punti3D(i), b = f.Punti3D((i + 1) Mod n)
-                    If DistanzaPuntoSegmento(mouse, Proietta(Ruota3Dglobale(a, DCglobale), DCglobale), Proietta(Ruota3Dglobale(b, DCglobale), DCglobale)) <= SnapRadiusPx Then lati.Add((a, b, f.OggettoOrigine))
+                    If DistanzaPuntoSegmento(mouse, DCglobale.WorldToScreen(a), DCglobale.WorldToScreen(b)) <= SnapRadiusPx Then lati.Add((a, b, f.OggettoOrigine))
                 Next
             Next
             For i As Integer = 0 To lati.Count - 2

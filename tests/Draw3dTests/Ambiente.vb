@@ -74,14 +74,15 @@ Public Module Ambiente
     End Function
 
     ''' <summary>
-    ''' Esegue azione sul primo form di tipo T che si apre (anche modale) mentre gira codice; il form
+    ''' Esegue azione sul primo form di tipo T (e col titolo dato, se c'è: così anche un MsgBox o un
+    ''' InputBox, che non hanno classe propria) che si apre, anche modale, mentre gira codice; il form
     ''' resta aperto se azione non lo chiude.
     ''' </summary>
-    Public Sub AlProssimoForm(Of T As Form)(azione As Action(Of T))
+    Public Sub AlProssimoForm(Of T As Form)(azione As Action(Of T), Optional titolo As String = Nothing)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (titolo Is Nothing OrElse x.Text = titolo))
                 If f Is Nothing Then Return
                 timer.Stop()
                 timer.Dispose()

@@ -68,11 +68,10 @@ Public Class ServerTests
         Dim testo As String = Nothing
         ImpostazioniDiProva()
         Global.Draw3d_Net9.My.MySettings.Default.URL_Aggiornamenti = $"http://127.0.0.1:{PortaLibera()}/update.php"
-        AlProssimoDialogo("Controlla gli Aggiornamenti",
-                          Sub(f)
-                              testo = TestoMessaggio(f)
-                              f.Close()
-                          End Sub)
+        AlProssimoForm(Of Form)(Sub(f)
+                                    testo = TestoMessaggio(f)
+                                    f.Close()
+                                End Sub, "Controlla gli Aggiornamenti")
         ModDraw3D.ControllaAggiornamenti(True)
 
         Assert.StartsWith("Impossibile connettersi al Server.", testo)
@@ -88,17 +87,16 @@ Public Class ServerTests
                 .Licenza = ""
                 .URL_Licenza = srv.Url & "licenza"
                 Try
-                    AlProssimoDialogo("Attiva Software",
+                    AlProssimoForm(Of Form)(
                         Sub(ib)
                             ib.Controls.OfType(Of TextBox)().Single().Text = "PROVA-0000-0000"
                             ' poi il messaggio con la risposta del server, stesso titolo
-                            AlProssimoDialogo("Attiva Software",
-                                              Sub(m)
-                                                  testo = TestoMessaggio(m)
-                                                  m.Close()
-                                              End Sub)
+                            AlProssimoForm(Of Form)(Sub(m)
+                                                        testo = TestoMessaggio(m)
+                                                        m.Close()
+                                                    End Sub, "Attiva Software")
                             CType(ib.AcceptButton, Button).PerformClick()
-                        End Sub)
+                        End Sub, "Attiva Software")
                     f.AttivaSoftwareToolStripMenuItem.PerformClick()
 
                     Assert.Contains("non è stato accettato dal Server", testo)
@@ -113,21 +111,6 @@ Public Class ServerTests
 
 
 
-
-    ''' <summary>Come Ambiente.AlProssimoForm, per un dialogo senza classe propria (MsgBox, InputBox) scelto dal titolo.</summary>
-    Private Shared Sub AlProssimoDialogo(titolo As String, azione As Action(Of Form))
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                Dim f = Application.OpenForms.OfType(Of Form)().FirstOrDefault(
-                    Function(x) x.Visible AndAlso x.Text = titolo AndAlso TypeOf x IsNot FrmDraw)
-                If f Is Nothing Then Return
-                timer.Stop()
-                timer.Dispose()
-                azione(f)
-            End Sub
-        timer.Start()
-    End Sub
 
     ''' <summary>Il testo di un MsgBox: sotto Mono è il campo privato msgbox_text del suo form.</summary>
     Private Shared Function TestoMessaggio(f As Form) As String
