@@ -18,6 +18,7 @@ Public Class FinestraTests
 
     Public Sub New()
         f = FinestraConProgetto()
+        ModDraw3D.CancellaComando()     ' nessun comando lasciato da altre prove (es. "Evidenzia" dal Database)
         AddHandler guardia.Tick, AddressOf ChiudiDialoghi
         guardia.Start()
     End Sub
