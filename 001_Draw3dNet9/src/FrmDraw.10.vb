@@ -561,6 +561,10 @@ Partial Public Class FrmDraw
     Private Sub PictureBoxOverlay_MouseUp(sender As Object, e As MouseEventArgs) Handles PictureBoxOverlay.MouseUp
         If DCglobale.isDragging Then
             DCglobale.isDragging = False
+            ' Le caselle mostrano gli angoli lasciati dalla rotazione; il testo uguale all'angolo non ridisegna
+            TxtAngX.Text = Format(DCglobale.angRotX, "0.##")
+            TxtAngY.Text = Format(DCglobale.angRotY, "0.##")
+            TxtAngZ.Text = Format(DCglobale.angRotZ, "0.##")
             refreshDraw()
         End If
     End Sub

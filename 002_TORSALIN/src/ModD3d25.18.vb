@@ -348,14 +348,16 @@ Partial Public Module ModD3d25
         Dim attivo As Boolean = o IsNot Nothing AndAlso o Is OggettoAttivo
         Dim evidenzia As Boolean = attivo OrElse OggettoEvidenziato(o)
 
-        ' Oggetti con disegno proprio
+        ' Oggetti con disegno proprio, al posto dei punti della faccia (in un oggetto composto già ruotati)
         Select Case True
             Case TypeOf o Is Testo
-                DisegnaTesto(CType(o, Testo), dc, evidenzia) : Exit Sub
+                DisegnaTesto(CType(o, Testo), dc, evidenzia, f.Punti3D) : Exit Sub
             Case TypeOf o Is Immagine
-                DisegnaImmagine(CType(o, Immagine), dc, dc.ColoreSfondo, evidenzia) : Exit Sub
+                DisegnaImmagine(CType(o, Immagine), dc, dc.ColoreSfondo, evidenzia, f.Punti3D) : Exit Sub
             Case TypeOf o Is Quota
-                DisegnaQuota(CType(o, Quota), dc, evidenzia) : Exit Sub
+                Dim q As Quota = CType(CType(o, Quota).CopiaTraslata(0, 0, 0, Nothing, Nothing), Quota)
+                q.Punto1 = f.Punti3D(0) : q.Punto2 = f.Punti3D(1)
+                DisegnaQuota(q, dc, evidenzia) : Exit Sub
         End Select
 
         If Not ProiettaSeServe(f, dc) Then Exit Sub
@@ -762,9 +764,10 @@ Partial Public Module ModD3d25
     ''' in unità del mondo è la dimensione in punti per K_WORLD_PER_POINT. nCarRiga (se > 0) va a
     ''' capo dopo quel numero di caratteri, Interlinea (se > 0) moltiplica la distanza tra le righe.
     ''' Con SfondoOpaco il blocco è riempito con ColoreSfondo. Con DCglobale.TextAlwaysOr il testo
-    ''' resta orizzontale sullo schermo. Con evidenzia è in oro e incorniciato.
+    ''' resta orizzontale sullo schermo. Con evidenzia è in oro e incorniciato. Un riquadro dato (i
+    ''' vertici della faccia del testo) sostituisce posizione e angoli.
     ''' </summary>
-    Public Sub DisegnaTesto(t As Testo, dc As DrawContext, evidenzia As Boolean)
+    Public Sub DisegnaTesto(t As Testo, dc As DrawContext, evidenzia As Boolean, Optional riquadro As Point3D() = Nothing)
         If t Is Nothing OrElse dc Is Nothing OrElse dc.Output Is Nothing OrElse t.Posizione Is Nothing Then Exit Sub
         Dim righe As List(Of String) = SpezzaRighe(t.Contenuto, t.nCarRiga)
         If righe.Count = 0 Then Exit Sub
@@ -798,7 +801,7 @@ Partial Public Module ModD3d25
             Dim m As Matrix
             If dc.TextAlwaysOr Then
                 ' Orizzontale a schermo: solo posizione e zoom
-                Dim pp As PointF = Proietta(Ruota3Dglobale(t.Posizione, dc), dc)
+                Dim pp As PointF = Proietta(Ruota3Dglobale(If(riquadro Is Nothing, t.Posizione, riquadro(0)), dc), dc)
                 Dim kPix As Single = CSng(k * dc.percZoom)
                 If kPix <= 0 OrElse Single.IsNaN(kPix) Then Exit Sub
                 m = New Matrix(kPix, 0, 0, kPix, pp.X, pp.Y - altezza * kPix)
@@ -808,6 +811,12 @@ Partial Public Module ModD3d25
                 Dim ey As Point3D = Ruota3Dlocale(New Point3D(0, -1, 0), t.Alfa, t.Beta, t.Gamma)
                 ' Angolo in alto a sinistra del blocco = Posizione + altezza lungo l'alto locale
                 Dim origine As New Point3D(t.Posizione.X - ey.X * hMondo, t.Posizione.Y - ey.Y * hMondo, t.Posizione.Z - ey.Z * hMondo)
+                If riquadro IsNot Nothing AndAlso riquadro.Length = 4 Then
+                    ' Riquadro dato (0,0), (0,H), (W,H), (W,0): assi e angolo in alto a sinistra da lì
+                    Dim vx As Vector3D = New Vector3D(riquadro(3).X - riquadro(0).X, riquadro(3).Y - riquadro(0).Y, riquadro(3).Z - riquadro(0).Z).Normalize()
+                    Dim vy As Vector3D = New Vector3D(riquadro(0).X - riquadro(1).X, riquadro(0).Y - riquadro(1).Y, riquadro(0).Z - riquadro(1).Z).Normalize()
+                    ex = New Point3D(vx.X, vx.Y, vx.Z) : ey = New Point3D(vy.X, vy.Y, vy.Z) : origine = riquadro(1)
+                End If
                 m = MatriceTrama(origine, New Vector3D(ex.X * k, ex.Y * k, ex.Z * k), New Vector3D(ey.X * k, ey.Y * k, ey.Z * k), dc)
                 If m Is Nothing Then Exit Sub     ' testo visto di taglio
             End If
@@ -872,15 +881,15 @@ Partial Public Module ModD3d25
     End Function
 
     ''' <summary>
-    ''' Disegna un oggetto Immagine sul suo rettangolo 3D (CalcolaVertici): prima lo sfondo col
+    ''' Disegna un oggetto Immagine sul suo rettangolo 3D (vertici se dati, altrimenti CalcolaVertici): prima lo sfondo col
     ''' colore dato, che copre ciò che sta dietro, poi l'immagine secondo il Layout ("Stira": tutta
     ''' l'immagine sul rettangolo; "Ripeti", "Ripeti Specchiando", "Nessuna": alla sua dimensione
     ''' fisica per ScalaX/ScalaY, ruotata di AngTrama). Se il file manca disegna il rettangolo con le
     ''' diagonali e il nome del file. La luce (dc.LuceAttiva) la vela; con evidenzia il bordo è oro.
     ''' </summary>
-    Public Sub DisegnaImmagine(img As Immagine, dc As DrawContext, coloreSfondo As Color, evidenzia As Boolean)
+    Public Sub DisegnaImmagine(img As Immagine, dc As DrawContext, coloreSfondo As Color, evidenzia As Boolean, Optional vertici As Point3D() = Nothing)
         If img Is Nothing OrElse dc Is Nothing OrElse dc.Output Is Nothing Then Exit Sub
-        Dim q() As Point3D = img.CalcolaVertici()
+        Dim q() As Point3D = If(vertici, img.CalcolaVertici())
         If q Is Nothing OrElse q.Length < 4 Then Exit Sub
         Dim g As Graphics = dc.Output
         ' q: 0 basso-sx, 1 alto-sx, 2 alto-dx, 3 basso-dx

@@ -359,6 +359,7 @@ Public Class FinestraTests
     Public Sub UnTrascinamentoSenzaComandoSpostaIlDisegnoColMouseELasciaGliAngoli()
         Dim x0 = DCglobale.X0, y0 = DCglobale.Y0
         Dim angoli = (DCglobale.angRotX, DCglobale.angRotY, DCglobale.angRotZ)
+        Dim caselle = (f.TxtAngX.Text, f.TxtAngY.Text, f.TxtAngZ.Text)
         Evento(f.PictureBoxOverlay, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
         Evento(f.PictureBoxOverlay, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 130, 80, 0))
         Evento(f.PictureBoxOverlay, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 130, 80, 0))
@@ -366,5 +367,23 @@ Public Class FinestraTests
         Assert.Equal(x0 + 30, DCglobale.X0, 2)
         Assert.Equal(y0 - 20, DCglobale.Y0, 2)
         Assert.Equal(angoli, (DCglobale.angRotX, DCglobale.angRotY, DCglobale.angRotZ))
+        Assert.Equal(caselle, (f.TxtAngX.Text, f.TxtAngY.Text, f.TxtAngZ.Text))
+    End Sub
+
+    <Fact>
+    Public Sub UnaRotazioneColMouseSiLeggeNelleCaselleEHomeRiportaLaVistaIniziale()
+        f.TShome.PerformClick()
+        Dim cx = f.PictureBox1.Width \ 2, cy = f.PictureBox1.Height \ 2
+        Evento(f, "OnKeyDown", New KeyEventArgs(Keys.ControlKey))
+        Evento(f.PictureBoxOverlay, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, cx + 100, cy, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, cx, cy + 100, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, cx, cy + 100, 0))
+        Evento(f, "OnKeyUp", New KeyEventArgs(Keys.ControlKey))
+
+        Assert.NotEqual(30, DCglobale.angRotZ, 1)
+        Assert.Equal(Format(DCglobale.angRotZ, "0.##"), f.TxtAngZ.Text)
+        f.TShome.PerformClick()
+        Assert.Equal(30, DCglobale.angRotZ, 3)
+        Assert.Equal("30", f.TxtAngZ.Text)
     End Sub
 End Class

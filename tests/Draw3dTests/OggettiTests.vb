@@ -182,4 +182,50 @@ Public Class OggettiTests
         Assert.Equal(5, suCopia.GeneraFacce()(0).Buchi(0)(0).Z, 4)
         Assert.Equal(0, su.VerticiInt(0).Z, 4)
     End Sub
+
+    <Fact>
+    Public Sub ImmagineTestoEQuotaDiUnOggettoCompostoRuotatoSiDisegnanoGirati()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "d3d_" & Guid.NewGuid().ToString("N") & ".png")
+        Using b As New Bitmap(8, 8)
+            Using g = Graphics.FromImage(b)
+                g.Clear(Color.Red)
+            End Using
+            b.Save(file, Imaging.ImageFormat.Png)
+        End Using
+        Dim img As New Immagine With {.NomeFile = file, .Posizione = New Point3D(3, 1, 0), .Larghezza = 2, .Altezza = 1, .Layout = "Stira"}
+        Dim txt As New Testo With {.Posizione = New Point3D(3, -3, 0), .Contenuto = "MMMM", .Carattere = New Font("Arial", 60),
+                                   .Colore = Color.Lime, .SfondoOpaco = True, .ColoreSfondo = Color.Lime}
+        Dim quo As New Quota With {.Punto1 = New Point3D(3, -1, 0), .Punto2 = New Point3D(7, -1, 0), .Colore = Color.Blue}
+        Dim oc As New OggettoComposto With {.Gamma = 90}
+        oc.Figli.AddRange({img, txt, quo})
+        Try
+            Using bmp As New Bitmap(800, 800)
+                Using g = Graphics.FromImage(bmp)
+                    g.Clear(Color.White)
+                    Dim dc As New DrawContext With {.X0 = 400, .Y0 = 400, .percZoom = 40, .Output = g, .ColoreSfondo = Color.White}
+                    Dim facce = oc.GeneraFacce()
+                    facce.ForEach(Sub(f) DisegnaFaccia(f, dc))
+                    ' Il colore di ogni figlio sta nel suo posto girato (media dei punti della faccia) e non in quello di partenza
+                    Dim colore = Function(p As Point3D) As Color
+                                     Dim s = Proietta(Ruota3Dglobale(p, dc), dc)
+                                     Return bmp.GetPixel(CInt(s.X), CInt(s.Y))
+                                 End Function
+                    Dim centro = Function(o As IOggettoDraw) As Point3D
+                                     Dim pts = facce.First(Function(f) f.OggettoOrigine Is o).Punti3D
+                                     Return New Point3D(pts.Average(Function(p) p.X), pts.Average(Function(p) p.Y), 0)
+                                 End Function
+                    Assert.Equal(Color.Red.ToArgb(), colore(centro(img)).ToArgb())
+                    Assert.NotEqual(Color.Red.ToArgb(), colore(New Point3D(4, 1.5, 0)).ToArgb())
+                    Assert.Equal(Color.Lime.ToArgb(), colore(centro(txt)).ToArgb())
+                    Assert.NotEqual(Color.Lime.ToArgb(), colore(New Point3D(3.2, -2.9, 0)).ToArgb())
+                    ' La linea di quota a un quarto tra gli estremi girati (1;3 → 1;7)
+                    Dim c = centro(quo)
+                    Assert.Equal(Color.Blue.ToArgb(), colore(New Point3D(c.X, c.Y - 1, 0)).ToArgb())
+                    Assert.NotEqual(Color.Blue.ToArgb(), colore(New Point3D(4, -1, 0)).ToArgb())
+                End Using
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
 End Class
