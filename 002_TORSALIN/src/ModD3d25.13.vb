@@ -66,6 +66,7 @@ Partial Public Module ModD3d25
             Case TypeOf f Is Arco : Return DirectCast(f, Arco).PuntoInizio
             Case TypeOf f Is Testo : Return DirectCast(f, Testo).Posizione
             Case TypeOf f Is Immagine : Return DirectCast(f, Immagine).Posizione
+            Case TypeOf f Is Quota : Return DirectCast(f, Quota).Punto1
             Case TypeOf f Is Cubo : Return DirectCast(f, Cubo).Posizione
             Case TypeOf f Is Sfera : Return DirectCast(f, Sfera).Centro
             Case TypeOf f Is Cilindro : Return DirectCast(f, Cilindro).Punto1

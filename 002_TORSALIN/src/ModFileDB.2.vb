@@ -506,6 +506,7 @@ Partial Public Module ModFileDB
                         End Try
 
                         Dim Ogg As New Testo With {
+                            .IdOggettoPadre = CInt(Lettore("IdOggettoPadre")),
                             .Posizione = New Point3D(CSng(Lettore("PosizioneX")), CSng(Lettore("PosizioneY")), CSng(Lettore("PosizioneZ"))),
                             .Alfa = CSng(Lettore("Alfa")),
                             .Beta = CSng(Lettore("Beta")),

@@ -274,13 +274,14 @@ Public Class DialoghiBTests
     End Sub
 
     <Fact>
-    Public Sub UnOggettoCompostoConUnImmagineSiApreSiVedeERegistraLeModifiche()
+    Public Sub UnOggettoCompostoConImmagineEQuotaSiApreSiVedeERegistraLeModifiche()
         Finestra()
         Dim c As New Cubo With {.Lato = 2}
         Dim i As New Immagine With {.Posizione = New Point3D(3, 0, 0), .Larghezza = 2, .Altezza = 1}
-        Cubi.Add(c) : Immagini.Add(i)
+        Dim q As New Quota With {.Punto1 = New Point3D(0, -2, 0), .Punto2 = New Point3D(4, -2, 0)}
+        Cubi.Add(c) : Immagini.Add(i) : Quote.Add(q)
         Dim oc As New OggettoComposto With {.Descrizione = "con immagine"}
-        oc.Figli.AddRange({c, i})
+        oc.Figli.AddRange({c, i, q})
         OggettiComposti.Add(oc)
         DB_AggiungiOggetto(oc)
         Scheda(Of FrmOggettoComposto)(Sub() ApriSchedaOggetto("OggettoComposto", "Modifica", oc.ID),
@@ -291,6 +292,7 @@ Public Class DialoghiBTests
             End Sub)
         Assert.Equal("modificato", DB_LeggiOggettoComposto(oc.ID).Descrizione)
         Assert.Equal(oc.ID, DB_LeggiImmagine(i.ID).IdOggettoPadre)
+        Assert.Equal(oc.ID, DB_LeggiQuota(q.ID).IdOggettoPadre)
     End Sub
 
     <Fact>

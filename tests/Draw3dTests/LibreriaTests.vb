@@ -51,13 +51,17 @@ Public Class LibreriaTests
     Public Sub IlFileDiProgettoRileggeGliStessiOggetti()
         NuovoProgetto()
         DisegnoDiProva()
+        Dim t As New Testo With {.Posizione = New Point3D(20, 3, 0), .Contenuto = "etichetta", .IdOggettoPadre = OggettiComposti.Single().ID}
+        Testi.Add(t) : DB_AggiungiTesto(t)
+        OggettiComposti.Single().Figli.Insert(0, t)     ' i figli si rileggono nell'ordine dei tipi: Testi prima di Cubi
         Dim prima = Istantanea()
 
         LeggiFile()
 
         Assert.Equal(prima, Istantanea())
-        Assert.Equal(1, OggettiComposti.Single().Figli.Count)
-        Assert.Same(Cubi.Single(), OggettiComposti.Single().Figli(0))
+        Assert.Equal(2, OggettiComposti.Single().Figli.Count)
+        Assert.Same(Testi.Single(), OggettiComposti.Single().Figli(0))
+        Assert.Same(Cubi.Single(), OggettiComposti.Single().Figli(1))
     End Sub
 
     ''' <summary>Conta le entità della sezione ENTITIES di un DXF per nome (codice di gruppo 0).</summary>
