@@ -162,7 +162,7 @@ Partial Module ModDraw3D
 		Select Case ModD3d25.ComandoDisegno.Descr
 
 
-			Case ""
+			Case "", "Evidenzia"
 				If dc.isDragging Then
 					' Shift rotates about dc.X0 and dc.Y0, Ctrl about the picture centre. The
 					' plain drag passes False to RuotaSistema.

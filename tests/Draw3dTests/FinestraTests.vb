@@ -356,7 +356,7 @@ Public Class FinestraTests
     End Sub
 
     <Fact>
-    Public Sub UnTrascinamentoSenzaComandoSpostaIlDisegnoColMouseELasciaGliAngoli()
+    Public Sub UnTrascinamentoSenzaComandoOConUnOggettoEvidenziatoSpostaIlDisegnoELasciaGliAngoli()
         Dim x0 = DCglobale.X0, y0 = DCglobale.Y0
         Dim angoli = (DCglobale.angRotX, DCglobale.angRotY, DCglobale.angRotZ)
         Dim caselle = (f.TxtAngX.Text, f.TxtAngY.Text, f.TxtAngZ.Text)
@@ -368,6 +368,14 @@ Public Class FinestraTests
         Assert.Equal(y0 - 20, DCglobale.Y0, 2)
         Assert.Equal(angoli, (DCglobale.angRotX, DCglobale.angRotY, DCglobale.angRotZ))
         Assert.Equal(caselle, (f.TxtAngX.Text, f.TxtAngY.Text, f.TxtAngZ.Text))
+
+        ' Con un oggetto evidenziato dal Database ("Evidenzia") il trascinamento sposta ancora
+        ModDraw3D.AggiornaOggettoAttivo(AggiungiCubo().ID, "Cubi")
+        Assert.Equal("Evidenzia", ComandoDisegno.Descr)
+        Evento(f.PictureBoxOverlay, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 90, 100, 0))
+        Evento(f.PictureBoxOverlay, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 90, 100, 0))
+        Assert.Equal(x0 + 20, DCglobale.X0, 2)
     End Sub
 
     <Fact>
