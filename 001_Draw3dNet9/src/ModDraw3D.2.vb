@@ -88,8 +88,8 @@ Partial Module ModDraw3D
             ' ora x il click sx che esegue il comando
             ' ************************************************************** GESTIONE DEL COMANDO CORRENTE ************************************************************************************
             Select Case ComandoDisegno.Descr
-                ' With no active command (or only a highlight), the click starts a pan. CInt rounds to the nearest
-                ' integer with halves going to even, so 10.5 is stored as 10.
+                ' With no active command (or only a highlight), the click starts a pan. CInt
+                ' rounds to the nearest integer with halves going to even, so 10.5 is stored as 10.
                 Case "", "Evidenzia"
                     'Pan orizzontale e verticale
                     DC.isDragging = True

@@ -348,7 +348,7 @@ Partial Public Module ModD3d25
         Dim attivo As Boolean = o IsNot Nothing AndAlso o Is OggettoAttivo
         Dim evidenzia As Boolean = attivo OrElse OggettoEvidenziato(o)
 
-        ' Oggetti con disegno proprio, al posto dei punti della faccia (in un oggetto composto già ruotati)
+        ' Oggetti con disegno proprio, sui punti della faccia (in un oggetto composto già ruotati)
         Select Case True
             Case TypeOf o Is Testo
                 DisegnaTesto(CType(o, Testo), dc, evidenzia, f.Punti3D) : Exit Sub
@@ -881,11 +881,12 @@ Partial Public Module ModD3d25
     End Function
 
     ''' <summary>
-    ''' Disegna un oggetto Immagine sul suo rettangolo 3D (vertici se dati, altrimenti CalcolaVertici): prima lo sfondo col
-    ''' colore dato, che copre ciò che sta dietro, poi l'immagine secondo il Layout ("Stira": tutta
-    ''' l'immagine sul rettangolo; "Ripeti", "Ripeti Specchiando", "Nessuna": alla sua dimensione
-    ''' fisica per ScalaX/ScalaY, ruotata di AngTrama). Se il file manca disegna il rettangolo con le
-    ''' diagonali e il nome del file. La luce (dc.LuceAttiva) la vela; con evidenzia il bordo è oro.
+    ''' Disegna un oggetto Immagine sul suo rettangolo 3D (vertici se dati, altrimenti CalcolaVertici):
+    ''' prima lo sfondo col colore dato, che copre ciò che sta dietro, poi l'immagine secondo il Layout
+    ''' ("Stira": tutta l'immagine sul rettangolo; "Ripeti", "Ripeti Specchiando", "Nessuna": alla sua
+    ''' dimensione fisica per ScalaX/ScalaY, ruotata di AngTrama). Se il file manca disegna il
+    ''' rettangolo con le diagonali e il nome del file. La luce (dc.LuceAttiva) la vela; con evidenzia
+    ''' il bordo è oro.
     ''' </summary>
     Public Sub DisegnaImmagine(img As Immagine, dc As DrawContext, coloreSfondo As Color, evidenzia As Boolean, Optional vertici As Point3D() = Nothing)
         If img Is Nothing OrElse dc Is Nothing OrElse dc.Output Is Nothing Then Exit Sub
