@@ -40,6 +40,18 @@ Public Module Ambiente
         Return percorso
     End Function
 
+    ''' <summary>Un file PNG di 8×8 pixel tutti del colore dato, nella cartella temporanea; ne restituisce il percorso.</summary>
+    Public Function FileImmagine(colore As Color) As String
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "d3d_" & Guid.NewGuid().ToString("N") & ".png")
+        Using b As New Bitmap(8, 8)
+            Using g = Graphics.FromImage(b)
+                g.Clear(colore)
+            End Using
+            b.Save(file, Imaging.ImageFormat.Png)
+        End Using
+        Return file
+    End Function
+
     ''' <summary>Impostazioni che tengono le prove lontane dalla rete: il controllo aggiornamenti va su una porta chiusa.</summary>
     Public Sub ImpostazioniDiProva()
         With Global.Draw3d_Net9.My.MySettings.Default

@@ -144,13 +144,7 @@ Public Class DialoghiBTests
     <Fact>
     Public Sub UnImmagineDalMenuSiVedeNellAnteprimaEEntraNelFile()
         Dim frm = Finestra()
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "d3d_" & Guid.NewGuid().ToString("N") & ".png")
-        Using b As New Bitmap(16, 16)
-            Using g = Graphics.FromImage(b)
-                g.Clear(Color.Magenta)
-            End Using
-            b.Save(file, Imaging.ImageFormat.Png)
-        End Using
+        Dim file = FileImmagine(Color.Magenta)
         Dim magenta As Integer = 0
         Try
             Scheda(Of FrmImmagine)(AddressOf frm.ImmagineToolStripMenuItem.PerformClick,

@@ -185,13 +185,7 @@ Public Class OggettiTests
 
     <Fact>
     Public Sub ImmagineTestoEQuotaDiUnOggettoCompostoRuotatoSiDisegnanoGirati()
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "d3d_" & Guid.NewGuid().ToString("N") & ".png")
-        Using b As New Bitmap(8, 8)
-            Using g = Graphics.FromImage(b)
-                g.Clear(Color.Red)
-            End Using
-            b.Save(file, Imaging.ImageFormat.Png)
-        End Using
+        Dim file = FileImmagine(Color.Red)
         Dim img As New Immagine With {.NomeFile = file, .Posizione = New Point3D(3, 1, 0), .Larghezza = 2, .Altezza = 1, .Layout = "Stira"}
         Dim txt As New Testo With {.Posizione = New Point3D(3, -3, 0), .Contenuto = "MMMM", .Carattere = New Font("Arial", 60),
                                    .Colore = Color.Lime, .SfondoOpaco = True, .ColoreSfondo = Color.Lime}
