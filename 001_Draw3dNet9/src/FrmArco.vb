@@ -127,6 +127,7 @@ Public Class FrmArco
         End If
 
         Arco.Campitura = Tipo
+        datiModificati = True
 
         PicArco.Invalidate()
 
@@ -325,14 +326,13 @@ Public Class FrmArco
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        datiModificati = True
-
         ColorDialog1.Color = Button4.BackColor
         ColorDialog1.FullOpen = True
         If ColorDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             Arco.ColoreRiempimento = ColorDialog1.Color
             Button4.BackColor = Arco.ColoreRiempimento
             PicArco.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -421,16 +421,14 @@ Public Class FrmArco
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         ' Only the file name without its folder is kept. The copy below places the file under
         ' DirFileImage with that name, overwriting any file already there.
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
 
         If OpenFileDialog1.FileName = "" Then Exit Sub
         'occhio che non legge i files presenti nelle subirectories.....ok e
         'occhio che non verifica che siano effettivamente immagini.....ok
-        On Error Resume Next
-        My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage + OpenFileDialog1.SafeFileName, True)
+        If CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
     End Sub
     Private Sub BtnApply_Click(sender As Object, e As EventArgs) Handles BtnApply.Click
         Dim iNomeFile As String = TxtFileImmagine.Text

@@ -85,4 +85,22 @@ Partial Module ModDraw3D
 
     End Sub
 
+    ''' <summary>
+    ''' Copies an image picked in a file dialog into DirFileImage under its bare name, overwriting a
+    ''' file of that name, unless it already is that file. A failed copy is shown to the user and
+    ''' gives False, so the caller keeps its previous image name.
+    ''' </summary>
+    Public Function CopiaInDirFileImage(fileScelto As String, titolo As String) As Boolean
+        Dim destinazione As String = DirFileImage + IO.Path.GetFileName(fileScelto)
+        Try
+            If Not String.Equals(IO.Path.GetFullPath(fileScelto), IO.Path.GetFullPath(destinazione), StringComparison.OrdinalIgnoreCase) Then
+                My.Computer.FileSystem.CopyFile(fileScelto, destinazione, True)
+            End If
+            Return True
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, titolo)
+            Return False
+        End Try
+    End Function
+
 End Module
