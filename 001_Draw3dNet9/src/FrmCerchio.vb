@@ -174,13 +174,13 @@ Public Class FrmCerchio
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        datiModificati = True
         ColorDialog1.Color = Button4.BackColor
         ColorDialog1.FullOpen = True
         If ColorDialog1.ShowDialog() = DialogResult.OK Then
             Cerchio.ColoreRiempimento = ColorDialog1.Color
             Button4.BackColor = Cerchio.ColoreRiempimento
             PicCerchio.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -560,15 +560,13 @@ Public Class FrmCerchio
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = CStr(ModD3d25.DirFileImage)
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' Only the file name is kept, because the file is copied into DirFileImage, overwriting
         ' any file with the same name.
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         If OpenFileDialog1.FileName <> "" Then
-            On Error Resume Next
-            My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, CStr(ModD3d25.DirFileImage + OpenFileDialog1.SafeFileName), True)
-            On Error GoTo 0
+            If Not CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then Exit Sub
         End If
+        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
     End Sub
 
     Private Sub BtnApply_Click(sender As Object, e As EventArgs) Handles BtnApply.Click
