@@ -436,6 +436,7 @@ Public Class FrmCilindro
         Button5.BackColor = Button4.BackColor
         Cilindro.ColoreBaseSuperiore = Button3.BackColor
         Cilindro.ColoreBaseInferiore = Button5.BackColor
+        datiModificati = True
         PicCilindro.Invalidate()
     End Sub
 
