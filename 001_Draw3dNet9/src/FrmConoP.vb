@@ -18,7 +18,7 @@ Public Class FrmConoP
     Dim Piramide As New Piramide
 
     ''' <summary>
-    ''' Set only by the image panel, the construction-line toggle and Apply; FormClosing prompts and
+    ''' Set by every edit made in the form; FormClosing prompts and
     ''' restores from the database only while it is True.
     ''' </summary>
     Dim datiModificati As Boolean = False
@@ -132,6 +132,7 @@ Public Class FrmConoP
                     Piramide.CentroBase.X = CDbl(TextBox1.Text)
             End Select
             PicConoP.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -144,6 +145,7 @@ Public Class FrmConoP
                     Piramide.CentroBase.Y = CDbl(TextBox2.Text)
             End Select
             PicConoP.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -156,6 +158,7 @@ Public Class FrmConoP
                     Piramide.CentroBase.Z = CDbl(TextBox3.Text)
             End Select
             PicConoP.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -168,6 +171,7 @@ Public Class FrmConoP
                     Piramide.Vertice.X = CDbl(TextBox4.Text)
             End Select
             PicConoP.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -180,6 +184,7 @@ Public Class FrmConoP
                     Piramide.Vertice.Y = CDbl(TextBox5.Text)
             End Select
             PicConoP.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -192,6 +197,7 @@ Public Class FrmConoP
                     Piramide.Vertice.Z = CDbl(TextBox6.Text)
             End Select
             PicConoP.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -205,6 +211,7 @@ Public Class FrmConoP
                     Piramide.BaseLato = CSng(TextBox7.Text)
             End Select
             PicConoP.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -212,6 +219,7 @@ Public Class FrmConoP
         ' The rotation angle exists only for the pyramid; Panel8 is hidden in cone mode.
         If IsNumeric(TextBox8.Text) AndAlso Trim(Split(Me.Text, "#")(0)) = "Piramide" Then
             Piramide.Angolo = CSng(TextBox8.Text)
+            datiModificati = True
             PicConoP.Invalidate()
         End If
     End Sub
@@ -222,6 +230,7 @@ Public Class FrmConoP
         ' button, so the colour stays as it was.
         ColorDialog1.ShowDialog()
         Button3.BackColor = ColorDialog1.Color
+        datiModificati = True
         Select Case Trim(Split(Me.Text, "#")(0))
             Case "Cono"
                 Cono.ColoreBase = ColorDialog1.Color
@@ -236,6 +245,7 @@ Public Class FrmConoP
         ColorDialog1.FullOpen = True
         ColorDialog1.ShowDialog()
         Button5.BackColor = ColorDialog1.Color
+        datiModificati = True
         Select Case Trim(Split(Me.Text, "#")(0))
             Case "Cono"
                 Cono.ColoreLaterale = ColorDialog1.Color
@@ -440,6 +450,7 @@ Public Class FrmConoP
         End Select
 
         PicConoP.Invalidate()
+        datiModificati = True
     End Sub
 
     Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
@@ -511,7 +522,7 @@ Public Class FrmConoP
             ToolStripButton5.Image = My.Resources.Cubo0
             Label9.Text = "Disegna Facce non visibili"
         Else
-            ToolStripButton5.Image = My.Resources.Cilindro2
+            ToolStripButton5.Image = My.Resources.Cubo
             Label9.Text = "Non Disegnare Facce non visibili"
         End If
         Select Case Trim(Split(Me.Text, "#")(0))
@@ -521,6 +532,7 @@ Public Class FrmConoP
                 Piramide.MostraFacceNascoste = Label9.Text = "Disegna Facce non visibili"
         End Select
         Button1.Visible = True
+        datiModificati = True
         PicConoP.Invalidate()
     End Sub
 
@@ -834,17 +846,14 @@ Public Class FrmConoP
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' Only the bare file name is kept, and the image is copied into DirFileImage, overwriting
-        ' a file of the same name; copy errors are ignored. The name is appended directly, so
-        ' DirFileImage must end with a path separator.
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
+        ' a file of the same name; a failed copy keeps the previous name. The name is appended
+        ' directly, so DirFileImage must end with a path separator.
         If OpenFileDialog1.FileName = "" Then
         Else
             'copia l'immagine nella directory DrameRelImage
-            On Error Resume Next
-            My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage + OpenFileDialog1.SafeFileName, True)
-            On Error GoTo 0
+            If CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
     End Sub
 
