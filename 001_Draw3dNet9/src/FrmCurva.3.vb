@@ -45,17 +45,19 @@ Partial Public Class FrmCurva
         If IsNumeric(TxtSpessore.Text) Then spess = TxtSpessore.Text
         spess *= 20
         If spess < 1.3 Then spess = 1.3
-        Dim pen As New Pen(BtnColore.BackColor, spess)
-        Dim penAlpha As New Pen(ModificaLuminositaColore(BtnColore.BackColor, 1.2), spess)
+        Using pen As New Pen(BtnColore.BackColor, spess)
+        Using penAlpha As New Pen(ModificaLuminositaColore(BtnColore.BackColor, 1.2), spess)
         Select Case Tipo
             ' The end point lies beyond the box, so the line spans the full width.
-            Case "Continua" : g.DrawLine(New Pen(BtnColore.BackColor, spess), 0, Y0, 2 * area.Width, Y0)
+            Case "Continua" : g.DrawLine(pen, 0, Y0, 2 * area.Width, Y0)
             Case "Tratteggiata" : pen.DashStyle = Drawing2D.DashStyle.Dash : g.DrawLine(pen, 0, Y0, 2 * area.Width, Y0)
             Case "Punteggiata" : pen.DashStyle = Drawing2D.DashStyle.Dot : g.DrawLine(pen, 0, Y0, 2 * area.Width, Y0)
             Case "Tratto-Punto" : pen.DashStyle = Drawing2D.DashStyle.DashDot : g.DrawLine(pen, 0, Y0, 2 * area.Width, Y0)
             ' The semitransparent sample is drawn in the colour lightened by factor 1.2.
             Case "Semitrasparente" : g.DrawLine(penAlpha, 0, Y0, 2 * area.Width, Y0)
         End Select
+        End Using
+        End Using
     End Sub
 #End Region
 
@@ -245,6 +247,7 @@ Prosegui1:
                         .S0 = Curva0.S0 : .S1 = Curva0.S1
                         .SpessoreLinea = Curva0.SpessoreLinea
                         .TipoCurva = Curva0.TipoCurva : .TipoLinea = Curva0.TipoLinea
+                        .Parametri = Curva0.Parametri
                     End With
                 Else
                     MsgBox("Attenzione!" & vbCrLf &
@@ -292,7 +295,7 @@ Prosegui1:
         ' w=5, so s=5 is one radian.
         Dim P As Double = CSng(If(IsNumeric(TxtPassoElica1.Text), TxtPassoElica1.Text, 0)) / (2 * Math.PI)
         If P = 0 Then
-            txtMsgElica1.Text = "p=0 → circonferenza: Porre S1<=2πR=" & 2 * Math.PI * R.ToString("0.###")
+            txtMsgElica1.Text = "p=0 → circonferenza: Porre S1<=2πR=" & (2 * Math.PI * R).ToString("0.###")
         End If
         Dim w As Double = Math.Sqrt(R ^ 2 + P ^ 2)
         txtMsgElica1.Text = ""
