@@ -277,6 +277,11 @@ Partial Public Class FrmCurva
             ' M is the change of radius per unit of s. For example, r0 = 2, r1 = 4 and s1 = 10
             ' give M = 0.2, and the rho factor is Sqrt(1 - 0.04)/0.2 ≈ 4.899.
             Dim M = (r1 - r0) / s1
+            If Abs(M) >= 1 Then
+                txtMsgElica2.Text = "Specificare |R(s1) - R(s0)| < s1"
+                BtnEqTipo2.Enabled = False
+                Exit Sub
+            End If
 
             Dim SÈ As String = "(" & r0.ToString("0.#####") & "+" & M.ToString("0.#####") & "*s)"
             Dim rho As String = (Math.Sqrt(1 - M ^ 2) / M).ToString("0.####") & "*(asinh(" & SÈ & "/" & K.ToString("0.#####") & ")-asinh(" & r0.ToString("0.#####") & "/" & K.ToString("0.#####") & "))"
