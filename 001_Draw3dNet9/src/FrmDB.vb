@@ -47,7 +47,9 @@ Public Class FrmDB
             End If
         End If
         ' Also removes TabPage1, which InitializeComponent creates.
+        Dim vecchiePagine As TabPage() = TabTabelle.TabPages.Cast(Of TabPage)().ToArray()
         TabTabelle.TabPages.Clear()
+        For Each p As TabPage In vecchiePagine : p.Dispose() : Next
         ' 1) OggettiBase (semplici)
         For Each sTipo In tipiBase
             Dim tabPage As New TabPage(sTipo)
@@ -548,7 +550,10 @@ Public Class FrmDB
         Dim tableName As String = tab.Text
         ' Removes the old grids. New ones are built, and CreaDataGrid attaches their handlers
         ' again.
+        Dim vecchiControlli As Control() = tab.Controls.Cast(Of Control)().ToArray()
         tab.Controls.Clear()
+        ' Disposed after the current event returns, since a grid raising it may be among them.
+        BeginInvoke(Sub() Array.ForEach(vecchiControlli, Sub(c) c.Dispose()))
         Select Case tableName
             Case "Polilinee"
                 CaricaTabPolilinee(tab)
