@@ -455,6 +455,7 @@ Partial Public Class FrmDisplay
 
         ' The image string is built only for an image fill. Any other fill clears it.
         If Strings.Left(TxtCampituraOggetti.Text, 8) = "Immagine" Then
+            If IsNumeric(TxtScalaXImg.Text) AndAlso IsNumeric(TxtScalaYImg.Text) AndAlso IsNumeric(TxtAngImg.Text) Then
             Dim ScalaXImg As Single = CSng(TxtScalaXImg.Text)
             Dim ScalaYImg As Single = CSng(TxtScalaYImg.Text)
             Dim AngImg As Single = CSng(TxtAngImg.Text)
@@ -462,6 +463,7 @@ Partial Public Class FrmDisplay
                            ";" & Format(ScalaYImg, "0.00") & _
                            ";" & Format(AngImg, "0.00") & _
                            ";" & CmbImageLayout.Text
+            End If
         Else
             DCdisplay.ImmagineOggetti = ""
         End If
@@ -489,9 +491,10 @@ Partial Public Class FrmDisplay
             DimPunto = 1
         End If
         DimPunto *= 20
-        Dim matP As New Pen(Button14.BackColor, 1)
+        Using matP As New Pen(Button14.BackColor, 1)
         DCdisplay.Output.DrawLine(matP, DCdisplay.posCursore.X - DimPunto, DCdisplay.posCursore.Y, DCdisplay.posCursore.X + DimPunto, DCdisplay.posCursore.Y)
         DCdisplay.Output.DrawLine(matP, DCdisplay.posCursore.X, DCdisplay.posCursore.Y - DimPunto, DCdisplay.posCursore.X, DCdisplay.posCursore.Y + DimPunto)
+        End Using
 
     End Sub
 End Class
