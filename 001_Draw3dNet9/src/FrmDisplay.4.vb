@@ -66,7 +66,7 @@ Partial Public Class FrmDisplay
         ' and cell 3 the line type. Moving that row changes what the preview reads.
         If IsNumeric(DgvParam.Rows(1).Cells(1).Value) Then linespessore = DgvParam.Rows(1).Cells(1).Value Else linespessore = My.Settings.SpessoreLinee
         Dim linecolore As Color
-        If IsNumeric(DgvParam.Rows(1).Cells(2).Value) Then linecolore = TORSALIN.ModD3d25.StringToColor(DgvParam.Rows(1).Cells(2).Value) Else linecolore = My.Settings.ColoreLinee
+        If DgvParam.Rows(1).Cells(2).Value <> "" Then linecolore = TORSALIN.ModD3d25.StringToColor(DgvParam.Rows(1).Cells(2).Value) Else linecolore = My.Settings.ColoreLinee
 
         Dim linetipo As String
         ' An empty line-type cell falls back to the saved default.
@@ -123,7 +123,7 @@ Partial Public Class FrmDisplay
             Next
 
             'Disegna Ombre (se devono stare sopra )
-            If ChkLuce.Checked And Me.chkOmbraT.Checked Then
+            If ChkLuce.Checked And Me.ChkOmbraO.Checked Then
                 ' Shadows cast on objects are drawn after the faces, otherwise the faces would
                 ' hide them.
                 TORSALIN.Ombra.DisegnaOmbreSuOggetti(faccepreordinate, DCdisplay, Nothing)
@@ -330,7 +330,9 @@ Partial Public Class FrmDisplay
             If Not sourceFile.Equals(destFile, StringComparison.OrdinalIgnoreCase) Then
                 Try
                     My.Computer.FileSystem.CopyFile(sourceFile, destFile, True)
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show(Me, ex.Message)
+                    Exit Sub
                 End Try
             End If
 
