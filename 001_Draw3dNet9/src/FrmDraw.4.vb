@@ -5,6 +5,8 @@ Imports TORSALIN.ModUndoRedo
 Partial Public Class FrmDraw
     Inherits Form
 
+    Private BlankCursor As Cursor
+
     Private Sub PictureBox1_Paint(sender As Object, e As PaintEventArgs) Handles PictureBox1.Paint
 
         Try
@@ -26,11 +28,16 @@ Partial Public Class FrmDraw
                 DisegnaScene()
 
                 ' The pointer over the drawing becomes a blank 1x1 icon once rendering ends.
-                Dim MyCursor As New Cursor(New Bitmap(1, 1).GetHicon)
-                PictureBox1.Cursor = MyCursor
+                If BlankCursor Is Nothing Then
+                    Using bmpCur As New Bitmap(1, 1)
+                        BlankCursor = New Cursor(bmpCur.GetHicon)
+                    End Using
+                End If
+                PictureBox1.Cursor = BlankCursor
             End If
 
         Catch ex As Exception
+            PictureBox1.Cursor = Cursors.Default
             MessageBox.Show("Errore durante il disegno: " & ex.Message & vbCrLf & vbCrLf & "Provare a nascondere tutto e visualizzare 1 oggetto alla volta, per aiutarci ad individuare il problema." & vbCrLf & "Contattare Nordvale Software e se possibile inviare file.", "Errore in DisegnaScena", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
@@ -353,6 +360,16 @@ Partial Public Class FrmDraw
 
     End Sub
 
+    Private Function CentroVista() As Point3D
+        Return InvertiCoordinate(PictureBox1.Width / 2, PictureBox1.Height / 2, Nothing)
+    End Function
+
+    Private Sub RicentraVista(P As Point3D)
+        Dim P2 = Proietta(Ruota3Dglobale(P, DCglobale), DCglobale)
+        DCglobale.X0 += (PictureBox1.Width / 2 - P2.X)
+        DCglobale.Y0 += (PictureBox1.Height / 2 - P2.Y)
+    End Sub
+
     Private Sub AltoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AltoToolStripMenuItem.Click
         ChangeTipoVista("Alto")
     End Sub
@@ -389,8 +406,10 @@ Partial Public Class FrmDraw
                 If Ang < -360 Or Ang > 360 Then
                     MessageBox.Show("L'angolo deve essere compreso tra -360 e 360 gradi.", "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Else
+                    Dim P As Point3D = CentroVista()
                     ChangeTipoVista("Manuale")
                     DCglobale.angRotX = Ang
+                    RicentraVista(P)
                     refreshDraw()
                 End If
             End If
@@ -404,8 +423,10 @@ Partial Public Class FrmDraw
                 If Ang < -360 Or Ang > 360 Then
                     MessageBox.Show("L'angolo deve essere compreso tra -360 e 360 gradi.", "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Else
+                    Dim P As Point3D = CentroVista()
                     ChangeTipoVista("Manuale")
                     DCglobale.angRotY = Ang
+                    RicentraVista(P)
                     refreshDraw()
                 End If
             End If
@@ -419,8 +440,10 @@ Partial Public Class FrmDraw
                 If Ang < -360 Or Ang > 360 Then
                     MessageBox.Show("L'angolo deve essere compreso tra -360 e 360 gradi.", "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Else
+                    Dim P As Point3D = CentroVista()
                     ChangeTipoVista("Manuale")
                     DCglobale.angRotZ = Ang
+                    RicentraVista(P)
 
                     If CardCmd.Visible Then
                         CardCmd.MostraAnteprima()
