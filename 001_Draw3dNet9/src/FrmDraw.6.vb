@@ -115,21 +115,14 @@ Partial Public Class FrmDraw
                         OpenFileDialog2.InitialDirectory = DirFileImage
                         OpenFileDialog2.FileName = Valore
 
-                        OpenFileDialog2.ShowDialog()
+                        If OpenFileDialog2.ShowDialog() <> DialogResult.OK Then Exit Sub
                         ' Only the bare file name is stored. The image is then expected to be
                         ' found in DirFileImage.
                         TextBoxEditNodo.Text = OpenFileDialog2.SafeFileName
                         TextBoxEditNodo.Tag = e.Node
                         If (OpenFileDialog2.FileName <> "") Then
-                            ' Any copy error is ignored, so the node is still updated with the
-                            ' file name.
-                            On Error Resume Next
-
-                            ' The name is appended to DirFileImage with no separator added, so
-                            ' DirFileImage must end with one.
-                            My.Computer.FileSystem.CopyFile(OpenFileDialog2.FileName, DirFileImage + OpenFileDialog2.SafeFileName, True)
-
-                            On Error GoTo 0
+                            ' A failed copy is told and leaves the node as it was.
+                            If Not CopiaInDirFileImage(OpenFileDialog2.FileName, Me.Text) Then Exit Sub
                         End If
 
                         AggiornaValoreCampoDaTextEdit()
@@ -154,17 +147,10 @@ Partial Public Class FrmDraw
         OpenFileDialog2.InitialDirectory = DirFileImage
         OpenFileDialog2.FileName = TxtFileImmagine.Text
 
-        OpenFileDialog2.ShowDialog()
+        If OpenFileDialog2.ShowDialog() <> DialogResult.OK Then Exit Sub
+        ' As in the tree handler, a failed copy is told and leaves the panel as it was.
+        If OpenFileDialog2.FileName <> "" AndAlso Not CopiaInDirFileImage(OpenFileDialog2.FileName, Me.Text) Then Exit Sub
         TxtFileImmagine.Text = OpenFileDialog2.SafeFileName
-        If (OpenFileDialog2.FileName <> "") Then
-            On Error Resume Next
-
-            ' As in the tree handler, copy errors are ignored and the panel update below still
-            ' runs.
-            My.Computer.FileSystem.CopyFile(OpenFileDialog2.FileName, DirFileImage + OpenFileDialog2.SafeFileName, True)
-
-            On Error GoTo 0
-        End If
 
 
         AggiornaValoreCampoDaPanelImage()
@@ -370,12 +356,14 @@ Partial Public Class FrmDraw
         ' the dialog closes, whatever its result.
         Dim Linea As New FrmLinea With {.IDLinea = -1}
         Linea.ShowDialog()
+        Linea.Dispose()
         refreshDraw()
     End Sub
 
     Private Sub PolilineaToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PolilineaToolStripMenuItem.Click
         Dim polilinea As New FrmPolilinea With {.IDPolilinea = -1}
         polilinea.ShowDialog()
+        polilinea.Dispose()
         refreshDraw()
     End Sub
 
@@ -383,6 +371,7 @@ Partial Public Class FrmDraw
         Dim cerchio As New FrmCerchio With {.IDCerchio = -1, _
                                             .Text = "Cerchio"}
         cerchio.ShowDialog()
+        cerchio.Dispose()
         refreshDraw()
     End Sub
 
@@ -390,6 +379,7 @@ Partial Public Class FrmDraw
         Dim arco As New FrmArco With {.IDArco = -1, _
                                       .Text = "Arco"}
         arco.ShowDialog()
+        arco.Dispose()
         refreshDraw()
     End Sub
 
@@ -406,12 +396,14 @@ Partial Public Class FrmDraw
         cubo.TextBox9.Visible = False
         cubo.Label7.Text = "Lato        L"
         cubo.ShowDialog()
+        cubo.Dispose()
         refreshDraw()
     End Sub
 
     Private Sub SferaToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SferaToolStripMenuItem.Click
         Dim sfera As New FrmSfera With {.IDSfera = -1}
         sfera.ShowDialog()
+        sfera.Dispose()
         refreshDraw()
     End Sub
 
@@ -425,12 +417,14 @@ Partial Public Class FrmDraw
         inst.TextBox9.Visible = True
         inst.Label7.Text = "Lunghezza"
         inst.ShowDialog()
+        inst.Dispose()
         refreshDraw()
     End Sub
 
     Private Sub CilindroToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CilindroToolStripMenuItem.Click
         Dim cilindro As New FrmCilindro With {.IDCilindro = -1}
         cilindro.ShowDialog()
+        cilindro.Dispose()
         refreshDraw()
     End Sub
 
@@ -440,6 +434,7 @@ Partial Public Class FrmDraw
         Dim diraggio As New FrmConoP With {.IDPiramide = -1, _
                                            .Text = "Piramide"}
         diraggio.ShowDialog()
+        diraggio.Dispose()
         refreshDraw()
     End Sub
 
@@ -447,12 +442,14 @@ Partial Public Class FrmDraw
         Dim diraggio As New FrmConoP With {.IDCono = -1, _
                                            .Text = "Cono"}
         diraggio.ShowDialog()
+        diraggio.Dispose()
         refreshDraw()
     End Sub
 
     Private Sub PoliedroToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PoliedroToolStripMenuItem.Click
         Dim poliedro As New FrmPoliedro With {.IDPoliedro = -1}
         poliedro.ShowDialog()
+        poliedro.Dispose()
         refreshDraw()
     End Sub
 End Class
