@@ -140,6 +140,7 @@ Partial Public Class FrmDraw
                             Else
                                 MsgBox("Modificare Proprietà da Barra Laterale o premere <Esc> per annullare comando.", MsgBoxStyle.Information)
                             End If
+                            Exit Sub
                     End Select
                 End If
 
