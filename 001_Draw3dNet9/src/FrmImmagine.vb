@@ -107,7 +107,9 @@ Public Class FrmImmagine
                 Try
                     ' An existing file with the same name in the image directory is overwritten.
                     My.Computer.FileSystem.CopyFile(sourceFile, targetFile, True)
-                Catch
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, Me.Text)
+                    Exit Sub
                 End Try
             End If
             TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
