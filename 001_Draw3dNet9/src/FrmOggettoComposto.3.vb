@@ -85,6 +85,7 @@ Partial Public Class FrmOggettoComposto
             Panel4.Visible = False
             Panel5.Visible = False
             TSfigli.Visible = True
+            Me.CancelButton = BtnAnnulla
         Else
             Me.Close()
         End If
@@ -395,7 +396,7 @@ Partial Public Class FrmOggettoComposto
         If e.KeyCode = Keys.Escape AndAlso Panel4.Visible Then
             Panel4.Visible = False
             TSfigli.Visible = True
-            datiModificati = True
+            Me.CancelButton = BtnAnnulla
             e.Handled = True
             Exit Sub
         End If
@@ -617,7 +618,7 @@ Partial Public Class FrmOggettoComposto
                 If UndoRedoInCorso Then
                     ' --- SOLO UNDO/REDO ---
                     Dim comando As String = ComandoDisegno.Descr
-                    Dim savedOggetti = OggettiSelezionati
+                    Dim savedOggetti = OggettiSelezionati.ToList()
                     ' EseguiComando acts on the current command description and selection. Both
                     ' are switched to a delete of this object only and put back right after the
                     ' call.
@@ -630,7 +631,10 @@ Partial Public Class FrmOggettoComposto
                     EseguiComando(False)
 
                     'ripristino
-                    OggettiSelezionati = savedOggetti
+                    OggettiSelezionati.Clear()
+                    For Each o In savedOggetti
+                        If o IsNot Oggetto Then OggettiSelezionati.Add(o)
+                    Next
                     ComandoDisegno.Descr = comando
 
                 Else
@@ -651,7 +655,7 @@ Partial Public Class FrmOggettoComposto
 
 
                     Dim comando As String = ComandoDisegno.Descr
-                    Dim savedOggetti = OggettiSelezionati
+                    Dim savedOggetti = OggettiSelezionati.ToList()
                     ComandoDisegno.Descr = "Cancella"
 
                     '  solo l’oggetto composto diventa selezionato, ma verranno regolarmente distrutti anche i figli
@@ -661,7 +665,10 @@ Partial Public Class FrmOggettoComposto
                     EseguiComando(False)
 
                     'ripristino
-                    OggettiSelezionati = savedOggetti
+                    OggettiSelezionati.Clear()
+                    For Each o In savedOggetti
+                        If o IsNot Oggetto Then OggettiSelezionati.Add(o)
+                    Next
                     ComandoDisegno.Descr = comando
 
                     'POST non ci sono
