@@ -106,12 +106,12 @@ Partial Public Class FrmOggettoComposto
                 res.Colore = p.ColoreLati
                 res.Immagine = p.Immagine
                 res.MostraFacceNascoste = p.MostraFacceNascoste
-            ' Immagine is not read for a sphere and stays empty in the result.
             Case "Sfera"
                 Dim s As Sfera = CType(oggetto, Sfera)
                 res.UsaRiempimento = True
                 res.Campitura = s.Campitura
                 res.Colore = s.Colore
+                res.Immagine = s.Immagine
                 res.MostraFacceNascoste = s.MostraFacceNascoste
             Case "Cilindro"
                 Dim c As Cilindro = CType(oggetto, Cilindro)
@@ -220,9 +220,11 @@ Partial Public Class FrmOggettoComposto
         If Label23.Text = "Non Disegnare Facce non visibili" Then
             ToolStripButton5.Image = My.Resources.Cubo2
             Label23.Text = "Disegna Facce non visibili"
+            ToolStripButton5.Tag = True
         Else
             ToolStripButton5.Image = My.Resources.Cubo3
             Label23.Text = "Non Disegnare Facce non visibili"
+            ToolStripButton5.Tag = False
         End If
         datiModificati = True
         PicOggetto.Invalidate()
@@ -292,14 +294,11 @@ Partial Public Class FrmOggettoComposto
         ' is joined by plain concatenation and must end with a path separator.
         OpenFileDialog1.InitialDirectory = DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> "" Then
-            ' Copy errors are ignored, so the name is kept even when the copy fails. An existing
-            ' file of the same name is overwritten.
-            On Error Resume Next
-            My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage & OpenFileDialog1.SafeFileName, True)
-            On Error GoTo 0
+            ' A failed copy keeps the previous name. An existing file of the same name is
+            ' overwritten.
+            If CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
     End Sub
 
@@ -355,7 +354,7 @@ Partial Public Class FrmOggettoComposto
             newModFillColor = True
         End If
         ' Tag must be a Boolean or a string CBool accepts, such as "True" or "False". The face
-        ' button's click handler does not set Tag.
+        ' button's click handler sets Tag on every toggle.
         If ToolStripButton5.Tag IsNot Nothing Then
             newModFacce = True
             newFacce = CBool(ToolStripButton5.Tag)
