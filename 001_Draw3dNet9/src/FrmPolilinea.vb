@@ -166,7 +166,7 @@ Public Class FrmPolilinea
             Case "Continua"
                 ' The line runs to twice the box width, so it always reaches past the right edge.
                 ' The part outside the box is clipped.
-                g.DrawLine(New Pen(Button3.BackColor, spessore), 0, Y, 2 * area.Width, Y)
+                g.DrawLine(penCont, 0, Y, 2 * area.Width, Y)
             Case "Tratteggiata"
                 penCont.DashStyle = Drawing2D.DashStyle.Dash
                 g.DrawLine(penCont, 0, Y, 2 * area.Width, Y)
@@ -179,6 +179,8 @@ Public Class FrmPolilinea
             Case "Semitrasparente"
                 g.DrawLine(penSemi, 0, Y, 2 * area.Width, Y)
         End Select
+        penCont.Dispose()
+        penSemi.Dispose()
 
     End Sub
 
