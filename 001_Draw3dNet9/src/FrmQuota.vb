@@ -51,7 +51,7 @@ Public Class FrmQuota
         Dim testoQuotata As String = Quota.TestoQuota
         ' Empty text or any numeric zero, such as "0" or "0,00", shows the measured distance
         ' instead.
-        If testoQuotata = "" OrElse (IsNumeric(testoQuotata) AndAlso Val(testoQuotata) = 0) Then
+        If testoQuotata = "" OrElse (IsNumeric(testoQuotata) AndAlso CDbl(testoQuotata) = 0) Then
             testoQuotata = ModD3d25.Distanza(Quota.Punto1, Quota.Punto2).ToString("0.00")
         End If
 
@@ -130,6 +130,7 @@ Public Class FrmQuota
         ' Pulizia risorse GDI+
         pennaLinea.Dispose()
         pennaTesto.Dispose()
+        If font IsNot Quota.Carattere Then font.Dispose()
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
