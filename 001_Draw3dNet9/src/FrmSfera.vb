@@ -251,6 +251,7 @@ Public Class FrmSfera
         End If
 
         Sfera.Campitura = Tipo
+        datiModificati = True
         PicSfera.Invalidate()
 
         ' A transparent sphere without construction lines draws nothing, so the warning is shown.
@@ -321,6 +322,7 @@ Public Class FrmSfera
         ' The state is read back from the label text, so these strings must match those set in
         ' MostraDatiSfera exactly.
         Sfera.MostraFacceNascoste = (Label9.Text = "Disegna Facce non visibili")
+        datiModificati = True
         PicSfera.Invalidate()
     End Sub
 
@@ -546,15 +548,12 @@ Public Class FrmSfera
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         If Not OpenFileDialog1.FileName = "" Then
-            On Error Resume Next
             ' The file is copied into DirFileImage under its bare name, overwriting any file with
             ' that name, and only the bare name is kept in TxtFileImmagine. DirFileImage must end
             ' with a path separator for this concatenation to form a valid path.
-            My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage + OpenFileDialog1.SafeFileName, True)
-            On Error GoTo 0
+            If CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
     End Sub
 
