@@ -112,7 +112,6 @@ Public Class FrmSuperficie
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        datiModificati = True
         'Colore riempimento
         ColorDialog1.Color = Button4.BackColor
         ColorDialog1.FullOpen = True    ' permette di inserire colori personalizzati
@@ -120,6 +119,7 @@ Public Class FrmSuperficie
             Superficie.ColoreRiempimento = ColorDialog1.Color
             Button4.BackColor = Superficie.ColoreRiempimento
             PicSup.Invalidate()
+            datiModificati = True
         End If
     End Sub
 
@@ -623,6 +623,7 @@ Public Class FrmSuperficie
                             .SpessoreLinea = ObjDB.SpessoreLinea
                             .TipoLinea = ObjDB.TipoLinea
                             .Vertici = ObjDB.Vertici
+                            .VerticiInt = ObjDB.VerticiInt
                         End With
                     Else
                         MsgBox("Attenzione!" & vbCrLf & "La Superficie specificata non esiste nel database." & vbCrLf & "Si consiglia di chiudere e riaprire il file.", MsgBoxStyle.Critical, "Database Corrupted")
@@ -640,9 +641,11 @@ Public Class FrmSuperficie
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' Only the bare file name is stored. The image is copied into DirFileImage, overwriting a
-        ' file of the same name, unless it already comes from there. Copy errors are ignored.
+        ' file of the same name, unless it already comes from there. If the copy fails, the user
+        ' is told and the previous name is kept.
+        Dim filePrecedente As String = TxtFileImmagine.Text
         TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         If OpenFileDialog1.FileName = "" Then Exit Sub
         Try
@@ -651,7 +654,9 @@ Public Class FrmSuperficie
             If OpenFileDialog1.FileName <> DirFileImage + OpenFileDialog1.SafeFileName Then
                 My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage + OpenFileDialog1.SafeFileName, True)
             End If
-        Catch
+        Catch ex As Exception
+            MsgBox("Impossibile copiare l'immagine nella cartella immagini." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, Text)
+            TxtFileImmagine.Text = filePrecedente
         End Try
     End Sub
 
