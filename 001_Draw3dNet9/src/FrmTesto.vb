@@ -122,8 +122,6 @@ Public Class FrmTesto
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
 
-        datiModificati = True
-
         ColorDialog1.Color = Button4.BackColor
         ColorDialog1.FullOpen = True
 
@@ -134,6 +132,8 @@ Public Class FrmTesto
 
             ' forza il ridisegno
             PicTesto.Invalidate()
+
+            datiModificati = True
         End If
 
     End Sub
