@@ -281,7 +281,7 @@ Partial Module ModDraw3D
 
                                     If kk < OggettiSelezionati.Count - 1 Then msg = msg & "; "
                                     If kk = OggettiSelezionati.Count - 1 Then msg = msg & ")"
-                                    If kk > 5 Then msg = msg & "..." : Exit For
+                                    If kk > 5 AndAlso kk < OggettiSelezionati.Count - 1 Then msg = msg & "...)" : Exit For
                                 Next
 
                                 ScriviComandoStorico(Space(15) & msg & vbCr)
@@ -438,7 +438,7 @@ Partial Module ModDraw3D
                         ComandoDisegno.Punto2 = New Point3D(Pf.X, Pf.Y, Pf.Z)
 
                         If ComandoDisegno.Descr = "Scala2Fase" Then
-                            ScriviComandoStorico(Space(15) & "Rapporto Scala:" & Format(Pf.X, "0.00") & vbCr)
+                            ScriviComandoStorico(Space(15) & "Rapporto Scala:" & Format(Distanza(ComandoDisegno.Punto1, ComandoDisegno.Punto2), "0.00") & vbCr)
                             ' The distance between the base point and the second point is
                             ' proposed as the scale ratio, written before EseguiComando runs.
                             ' Example: base (0,0,0), click (3,4,0) gives "5.00", with the
