@@ -159,6 +159,7 @@ Partial Module ModDraw3D
                     ' only after the curve form closes. The dialog result is not checked, so this
                     ' happens on both confirm and cancel.
                     Curva.ShowDialog()
+                    Curva.Dispose()
 
                     CancellaComando()
                     refreshDraw()
@@ -187,6 +188,7 @@ Partial Module ModDraw3D
                     ' The same as for the curve: the command ends after the dialog closes,
                     ' whatever its result.
                     Testo.ShowDialog()
+                    Testo.Dispose()
 
                     CancellaComando()
 
@@ -216,6 +218,7 @@ Partial Module ModDraw3D
                     ' The same as for the curve: the command ends after the dialog closes,
                     ' whatever its result.
                     Immagine.ShowDialog()
+                    Immagine.Dispose()
 
                     CancellaComando()
 
