@@ -29,7 +29,9 @@ Partial Module ModDraw3D
                 ' with the global view DCglobale.
                 Dim Punto1Trasf As PointF = Proietta(Ruota3Dglobale(ComandoDisegno.Punto1, DCglobale), DCglobale)
                 Dim Punto2Trasf As PointF = Proietta(Ruota3Dglobale(ComandoDisegno.Punto2, DCglobale), DCglobale)
-                ZoomArea(FrmDraw.PictureBox1.CreateGraphics, Punto1Trasf, Punto2Trasf)
+                Using g As Graphics = FrmDraw.PictureBox1.CreateGraphics
+                    ZoomArea(g, Punto1Trasf, Punto2Trasf)
+                End Using
                 If FrmDraw IsNot Nothing AndAlso FrmDraw.TSpercZoom IsNot Nothing Then _
                     FrmDraw.TSpercZoom.Text = Format(DCglobale.percZoom, "0.00")
 
@@ -39,7 +41,9 @@ Partial Module ModDraw3D
                 refreshDraw()
 
             Case "Zoom Tutto"
-                ZoomTutto(FrmDraw.PictureBox1.CreateGraphics)
+                Using g As Graphics = FrmDraw.PictureBox1.CreateGraphics
+                    ZoomTutto(g)
+                End Using
                 If FrmDraw IsNot Nothing AndAlso FrmDraw.TSpercZoom IsNot Nothing Then _
                     FrmDraw.TSpercZoom.Text = Format(DCglobale.percZoom, "0.00")
 
@@ -690,21 +694,25 @@ Partial Module ModDraw3D
             Case "Disegna Poliedro" '########## Doppioclick  ##########   
                 ' doppio click "termina poliedro"
 
+                ' Trasforma 
+                Dim Pol = TrasformaSuperficiSelezionateInPoliedro(ModD3d25.OggettiSelezionati)
+                ' When no polyhedron is produced, the command is cleared and Exit Select leaves
+                ' before the Try. The Finally below does not run for this path.
+                If Pol Is Nothing Then
+                    CancellaComando()
+                    refreshDraw()
+                    Exit Select
+                End If
                 If Not UndoRedoInCorso Then
                     BeginRigo("Disegna Poliedro")
                     For Each de As IOggettoDraw In OggettiSelezionati
                         If de Is Nothing Then Continue For
-                        ' Each selected surface is recorded as deleted before the transform. The
-                        ' same undo step then holds both the removed surfaces and the new
+                        ' Each selected surface is recorded as deleted once the polyhedron exists.
+                        ' The same undo step then holds both the removed surfaces and the new
                         ' polyhedron.
-                        AddDeletedAnte(de) 'Registra originale PRIMA della trasformazione: le superfici selezionate, che verranno eliminate
+                        AddDeletedAnte(de) 'Registra originale: le superfici selezionate, che verranno eliminate
                     Next de
                 End If
-                ' Trasforma 
-                Dim Pol = TrasformaSuperficiSelezionateInPoliedro(ModD3d25.OggettiSelezionati)
-                ' When no polyhedron is produced, Exit Select leaves before the Try. The Finally
-                ' below does not run for this path.
-                If Pol Is Nothing Then Exit Select
                 Try
                     Poliedri.Add(Pol)
                     DB_AggiungiPoliedro(Pol)
