@@ -269,6 +269,7 @@ Partial Module ModDraw3D
 		Dim applist As StringCollection
 		Dim i As Integer
 		' Gestione cronologia ultimi file
+		If String.IsNullOrEmpty(NomeProgetto) Then Exit Sub
 		If My.Settings.UltimiFile Is Nothing Then My.Settings.UltimiFile = New StringCollection()
 		applist = My.Settings.UltimiFile
 		' Rimuove, se esiste, il corrente per poi accodarlo in testa
