@@ -64,6 +64,7 @@ Public Class RecentFileCard
         PictureBox1.ContextMenuStrip = cms  ' sull'immagine
         LblName.ContextMenuStrip = cms      ' sulla label del nome
         LblMeta.ContextMenuStrip = cms      ' sulla label meta
+        AddHandler Disposed, Sub() cms.Dispose()
 
 
     End Sub
@@ -151,6 +152,7 @@ Public Class RecentFileCard
             ' The line is inset by radius so it stays on the straight top edge.
             g.DrawLine(hl, rc.Left + radius, rc.Top + 1, rc.Right - radius, rc.Top + 1)
         End Using
+        path.Dispose()
     End Sub
 
     ' Gestore click uniforme per tutta la card
@@ -188,7 +190,7 @@ Public Class RecentFileCard
 
                 Dim img As Image = Nothing
                 ' The preview is matched by base name only: png wins over jpg, and jpg over jpeg.
-                ' If none is found, the image already shown is kept.
+                ' If none is found, the empty-drawing placeholder is shown.
                 If File.Exists(pngPath) Then
                     img = LoadImageNoLock(pngPath)
                 ElseIf File.Exists(jpgPath) Then
@@ -197,9 +199,10 @@ Public Class RecentFileCard
                     img = LoadImageNoLock(jpegPath)
                 End If
 
-                If img IsNot Nothing Then
-                    PictureBox1.Image = img
-                End If
+                If img Is Nothing Then img = My.Resources.DrawVuota
+                Dim oldImg As Image = PictureBox1.Image
+                PictureBox1.Image = img
+                If oldImg IsNot Nothing AndAlso oldImg IsNot img Then oldImg.Dispose()
             Catch
             End Try
         End If
