@@ -70,6 +70,7 @@ Public Class TutorialCard
     End Property
 
     Private hovered As Boolean = False
+    Private _thumbGen As Integer = 0
     ''' <summary>
     ''' One client is shared by every card, so connections are reused.
     ''' </summary>
@@ -99,6 +100,7 @@ Public Class TutorialCard
                                                  If Not String.IsNullOrEmpty(Url) Then Clipboard.SetText(Url)
                                              End Sub)
         Me.ContextMenuStrip = mnu
+        AddHandler Me.Disposed, Sub() mnu.Dispose()
         ' Right-clicks over the picture box go to it, so it needs the menu itself.
         PictureBox1.ContextMenuStrip = mnu          ' importantissimo: la PB “inghiotte” il cursore
         LblTitle.ContextMenuStrip = mnu             ' opzionale
@@ -216,7 +218,7 @@ Public Class TutorialCard
         Dim radius As Integer = 8
 
         ' Path bordo
-        Dim path = New GraphicsPath()
+        Using path = New GraphicsPath()
         path.AddArc(rect.Left, rect.Top, radius, radius, 180, 90)
         path.AddArc(rect.Right - radius, rect.Top, radius, radius, 270, 90)
         path.AddArc(rect.Right - radius, rect.Bottom - radius, radius, radius, 0, 90)
@@ -252,6 +254,7 @@ Public Class TutorialCard
         Using pen = New Pen(If(hovered, Color.FromArgb(60, 120, 255), Color.FromArgb(160, 165, 180)), If(hovered, 2.0F, 1.5F))
             g.DrawPath(pen, path)
         End Using
+        End Using
 
     End Sub
 
@@ -264,6 +267,8 @@ Public Class TutorialCard
     End Sub
 
     Private Async Sub ApplyThumbnailAsync()
+        _thumbGen += 1
+        Dim gen As Integer = _thumbGen
         ' 1) reset placeholder
         Dim oldImg As Image = PictureBox1.Image
         PictureBox1.Image = My.Resources.Draw3D
@@ -290,6 +295,7 @@ Public Class TutorialCard
         }
             For Each u In candidates
                 loaded = Await TryLoadImageFromUrlAsync(u)
+                If gen <> _thumbGen Then Exit Sub
                 If loaded Then Exit For
             Next
         End If
@@ -303,12 +309,14 @@ Public Class TutorialCard
 
     ' ===== Helpers riusando la stessa HttpClient "_http" già usata sopra =====
     Private Async Function TryLoadImageFromUrlAsync(imgUrl As String) As Task(Of Boolean)
+        Dim gen As Integer = _thumbGen
         Try
             ' ResponseHeadersRead lets the status be checked before the body is read. Any failure,
             ' including bytes that are not an image, ends in the Catch and returns False.
             Using resp = Await _http.GetAsync(imgUrl, HttpCompletionOption.ResponseHeadersRead)
                 If Not resp.IsSuccessStatusCode Then Return False
                 Dim bytes() As Byte = Await resp.Content.ReadAsByteArrayAsync()
+                If gen <> _thumbGen Then Return False
                 Using ms As New IO.MemoryStream(bytes)
                     Using img As Image = Image.FromStream(ms)
                         ' The copy lets the stream and the decoded image be disposed: an image
