@@ -131,6 +131,7 @@ Partial Public Class FrmDraw
         ' ShowDialog blocks, so the redraw happens only after the dialog closes, whatever its
         ' result.
         FrmSuper.ShowDialog()
+        FrmSuper.Dispose()
         ModDraw3D.refreshDraw()
     End Sub
 
@@ -147,8 +148,9 @@ Partial Public Class FrmDraw
     Public Sub PopolaComboBoxOggettiSel()
         ComboBoxOggettiSel.Items.Clear()
         NumericUpDownEditNodo.Visible = False
-        ' When nothing is selected the context menu is left with its previous items.
+        ' When nothing is selected the context menu is emptied.
         If ModD3d25.OggettiSelezionati.Count = 0 Then
+            ContextMenuStripPicOverlay.Items.Clear()
             ComboBoxOggettiSel.Items.Add("Nessuno")
             ComboBoxOggettiSel.SelectedIndex = 0
         Else
