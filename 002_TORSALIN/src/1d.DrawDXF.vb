@@ -41,11 +41,14 @@ Public Module ImageCache
                 cached.LastAccessUtc = Date.UtcNow
                 Return (cached.Bmp, cached.PxPerMeterX, cached.PxPerMeterY)
             Else
-                _cache.TryRemove(fullPath, cached)
+                If _cache.TryRemove(fullPath, cached) AndAlso cached IsNot Nothing Then
+                    Try : cached.Bmp.Dispose() : Catch : End Try
+                End If
             End If
         End If
 
         Dim bmp As Bitmap = Nothing
+        Dim resX As Single = 0, resY As Single = 0
         Try
             ' FileShare.ReadWrite lets the file be read while another process has it open for
             ' writing.
@@ -55,6 +58,7 @@ Public Module ImageCache
                     ' here. An Image read from a stream needs that stream open for its whole
                     ' lifetime.
                     bmp = New Bitmap(img)
+                    resX = img.HorizontalResolution : resY = img.VerticalResolution
                 End Using
             End Using
         Catch
@@ -64,8 +68,8 @@ Public Module ImageCache
 
         ' Resolution is in DPI and one inch is 0.0254 m, so 96 DPI gives about 3779.5 px/m. Max(1,
         ' ...) keeps a zero resolution from giving zero or a division by zero later.
-        Dim pxPerMeterX As Single = Math.Max(1.0F, bmp.HorizontalResolution) / 0.0254F
-        Dim pxPerMeterY As Single = Math.Max(1.0F, bmp.VerticalResolution) / 0.0254F
+        Dim pxPerMeterX As Single = Math.Max(1.0F, resX) / 0.0254F
+        Dim pxPerMeterY As Single = Math.Max(1.0F, resY) / 0.0254F
         ' Values outside 100..100000 px/m (about 2.54..2540 DPI) fall back to 96 DPI, on each axis
         ' separately.
         If pxPerMeterX < 100 OrElse pxPerMeterX > 100000 Then pxPerMeterX = 96 / 0.0254F
@@ -137,7 +141,7 @@ Public Class Immagine
     Public Property ColoreRifObj As Color = Color.Transparent Implements IOggettoDraw.ColoreRifObj
 
     Public Function GetBox3D() As Box3D Implements IOggettoDraw.GetBox3D
-        Return CalcolaBoxDaVertici(CalcolaVertici.ToList)
+        Return CalcolaBoxDaVertici(CalcolaVertici())
     End Function
     Public Function GeneraFacce(Optional np As Integer = -1) As System.Collections.Generic.List(Of Faccia3D) Implements IOggettoDraw.GeneraFacce
         Dim f As New System.Collections.Generic.List(Of Faccia3D)
