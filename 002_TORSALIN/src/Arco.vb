@@ -76,6 +76,8 @@ Public Class Arco
             If Math.Abs(Vector3D.Dot(nrm, w1.Normalize())) > 0.99 Then
                 nrm = New Vector3D(0, 1, 0)
             End If
+            ' Keep only the part of the reference axis orthogonal to w1, so the plane contains the radii.
+            nrm = Vector3D.Cross(w1, Vector3D.Cross(nrm, w1))
         End If
         nrm = nrm.Normalize()
         ' Base nel piano ortogonale all'asse (normal nrm)
