@@ -552,12 +552,13 @@ Public Class Curva
             .S0 = Me.S0,
             .S1 = Me.S1,
             .DS = Me.DS,
+            .Parametri = Me.Parametri,
             .Ancora = New Point3D(Me.Ancora.X + dx, Me.Ancora.Y + dy, Me.Ancora.Z + dz),
             .IdOggettoPadre = Me.IdOggettoPadre,
             .ZOrder = Me.ZOrder
         }
-        ' The copy starts uncompiled and compiles on its first evaluation. Parametri and ID
-        ' are not carried over, so it keeps their defaults.
+        ' The copy starts uncompiled and compiles on its first evaluation. ID is not carried
+        ' over, so it keeps its default.
         Return copia
     End Function
 
