@@ -439,8 +439,8 @@ Partial Module ModD3d25
                     facce.Add(faceIdx.ToArray)
                 Next
 
-                ' proprietà minime attese: 9 campi post-geometria
-                If r.Length - ipt < 9 Then
+                ' proprietà minime attese: 11 campi post-geometria
+                If r.Length - ipt < 11 Then
                     i += 1 : Return Nothing
                 End If
                 Dim pld As New Poliedro With {
