@@ -72,7 +72,7 @@ Partial Public Module ModD3d25
         Next
 
         ' Applica trasformazione
-        For Each ogg In sourcesToTransform
+        For Each ogg In finalTargetsForModPre
             ' Only roots are transformed. SpecchiaOggetto recurses into children, so looping over
             ' allTargets would mirror children twice.
             If ogg IsNot Nothing Then SpecchiaOggetto(ogg, p1, p2)
