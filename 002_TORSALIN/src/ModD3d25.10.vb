@@ -86,6 +86,8 @@ Partial Public Module ModD3d25
             ' Only drawn labels update PrevPos, so a skipped label does not move the reference.
             PrevPos = nPos
         Next
+        nColor.Dispose()
+        fontFinal.Dispose()
     End Sub
 
     ''' <summary> Converte una Stringa in un colore: accetta sia la rappresentazione in esadecimale che il nome del colore.. </summary>
@@ -97,6 +99,7 @@ Partial Public Module ModD3d25
             ' Controllo per il formato HTML (es. "#FF5733")
             If s.StartsWith("#"c) OrElse (s.Length = 6 AndAlso Not s.Contains(","c)) Then
                 ' Prova a convertire da formato HTML
+                If Not s.StartsWith("#"c) AndAlso s.All(AddressOf Uri.IsHexDigit) Then s = "#" & s
                 result = ColorTranslator.FromHtml(s)
                 Return result
             End If
