@@ -153,6 +153,8 @@ Partial Public Module ModD3d25
 
         Catch ex As Exception
             msg = "Errore esportazione: " & ex.Message
+            Try : wb.Close(False) : Catch : End Try
+            Try : appExcel.Quit() : Catch : End Try
             Return False
         Finally
             appExcel.DisplayAlerts = oldAlerts
