@@ -316,7 +316,9 @@ Partial Public Module ModD3d25
 						If currentY + lineSpacing > infoRect.Bottom - padding Then Exit For
 						' The header line is drawn in a different font from the body.
 						If j = 0 Then
-							g.DrawString(linesForActualDraw(j), New Font("Segoe UI", 9.0F, FontStyle.Regular), Brushes.Black, infoRect.X + padding, currentY)
+							Using fontIntestazione As New Font("Segoe UI", 9.0F, FontStyle.Regular)
+								g.DrawString(linesForActualDraw(j), fontIntestazione, Brushes.Black, infoRect.X + padding, currentY)
+							End Using
 						Else
 							g.DrawString(linesForActualDraw(j), fontTesto, Brushes.Black, infoRect.X + padding, currentY)
 						End If
