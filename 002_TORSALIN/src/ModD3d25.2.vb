@@ -191,6 +191,11 @@ Partial Public Module ModD3d25
                                                     ' Each segment becomes a two-point face, and the
                                                     ' final loop draws exactly-two-point faces as lines.
                                                     estrusa.Add(New Faccia3D() With {.OggettoOrigine = New Polilinea() With {.Punti = New List(Of Point3D)({pA1, pA2}), .ClasseHighLight = cA}, .Punti3D = {New Point3D(pA1.X, pA1.Y, pA1.Z), New Point3D(pA2.X, pA2.Y, pA2.Z)}, .mostraNascoste = True, .Visibile = True, .Spessore = sA, .TipoTratteggio = tA})
+                                                    ' Spigoli di collegamento lungo il vettore di estrusione
+                                                    For Each pE In {pA1, pA2}
+                                                        Dim pT As New Point3D(pE.X + vLns.X, pE.Y + vLns.Y, pE.Z + vLns.Z)
+                                                        estrusa.Add(New Faccia3D() With {.OggettoOrigine = New Polilinea() With {.Punti = New List(Of Point3D)({pE, pT}), .ClasseHighLight = cA}, .Punti3D = {New Point3D(pE.X, pE.Y, pE.Z), pT}, .mostraNascoste = True, .Visibile = True, .Spessore = sA, .TipoTratteggio = tA})
+                                                    Next
                                                 End Sub
 
                             If TypeOf OgS Is Linea Then
@@ -459,9 +464,11 @@ Partial Public Module ModD3d25
                     End If
                     ''Genera e aggiunge il bordo Interno allungato a FacceSfalsate
                     If verticiForo IsNot Nothing AndAlso verticiForo.Count >= 2 Then
+                        ' Il contorno del foro si chiude ripetendo il primo punto e resta senza riempimento
+                        If verticiForo.Count >= 3 Then verticiForo.Add(verticiForo(0))
                         Dim fcSupIntZ As New Faccia3D With {
                         .IdOggetto = sIdea.ID,
-                        .OggettoOrigine = sIdea,
+                        .OggettoOrigine = New Polilinea(),
                         .Spessore = sIdea.SpessoreLinea,
                         .Campitura = "Trasparente",
                         .ColBordo = Color.Gold,
@@ -556,14 +563,13 @@ Partial Public Module ModD3d25
             Dim dPt = Distanza(ComandoDisegno.Punto1, ComandoDisegno.Punto2)
             Dim P1 = ComandoDisegno.Punto1
 
-            ' When any selected object has a selected vertex, the second half of the test below
-            ' passes for every visible face, so every face in FacceVisibili gets deformed, not
-            ' only the faces of selected objects.
+            ' A visible face is deformed only when its own object is selected or has a selected
+            ' vertex.
             For Each pf1 In FacceVisibili
                 If pf1.Punti3D Is Nothing Then Continue For
 
                 ' 2) Se l'oggetto o un suo vertice e' selezionato, applica la deformazione su FacceSfalsate
-                If OggettiSelezionati.Any(Function(x) x.ID = pf1.IdOggetto) OrElse OggettiSelezionati.Any(Function(x) VerticiSelezionati.Any(Function(v) v.Oggetto.ID = x.ID)) Then
+                If OggettiSelezionati.Any(Function(x) x.ID = pf1.IdOggetto) OrElse VerticiSelezionati.Any(Function(v) v.Oggetto.ID = pf1.IdOggetto) Then
 
                     ' Crea la faccia di anteprima
                     Dim pfEx As New Faccia3D With {.IdOggetto = pf1.IdOggetto, .OggettoOrigine = pf1.OggettoOrigine, .Spessore = pf1.Spessore, .mostraNascoste = True}
