@@ -465,6 +465,7 @@ Partial Public Module ModD3d25
                 End If
             End If
         Next
+        myIDFont.Dispose()
 
     End Sub
 
