@@ -113,7 +113,16 @@ Partial Public Module ModD3d25
                                             End Select
 
                                             Dim facceCil As List(Of Faccia3D) = cilPreview.GeneraFacce(-1)
-                                            For Each faccia In facceCil
+                                            Dim facceCilProiettate As New HashSet(Of Faccia3D)
+                                            ProiettaFacce(facceCilProiettate, facceCil, DC)
+                                            facceVisibili = facceCilProiettate.Where(
+                                                Function(f)
+                                                    Return f.mostraNascoste OrElse f.Visibile
+                                                End Function).ToHashSet()
+                                            For Each faccia In facceVisibili.OrderByDescending(
+                                                Function(fx)
+                                                    Return fx.MediaZ
+                                                End Function)
                                                 DisegnaFaccia(faccia, DC)
                                             Next
                                         End If
@@ -715,6 +724,9 @@ Partial Public Module ModD3d25
             End If
 
         End If
+
+        penDefault.Dispose()
+        penGrid.Dispose()
 
 
     End Sub
