@@ -479,7 +479,7 @@ Partial Public Module ModD3d25
                 Pen.DashStyle = Drawing2D.DashStyle.DashDot
             Case "Semitrasparente"
                 ' Semitrasparente uses alpha 100 of 255 and keeps a solid style.
-                Pen = New Pen(Color.FromArgb(100, colore), spessore)
+                Pen.Color = Color.FromArgb(100, colore)
 
 
         End Select
