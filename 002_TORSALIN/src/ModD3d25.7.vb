@@ -8,6 +8,9 @@ Partial Module ModD3d25
     ''' </summary>
     Public Const K_WORLD_PER_POINT As Single = 0.005
 
+    ' Font used for quotas that have no font of their own.
+    Private ReadOnly FontQuotaPredefinito As New Font("Arial", 8.25)
+
     Public Sub DisegnaQuota(q As Quota, DC As DrawContext, Optional evidenziaBordo As Boolean = False)
         ' Nothing is drawn without a quota, a context and a target Graphics.
         If q Is Nothing OrElse DC Is Nothing OrElse DC.Output Is Nothing Then Exit Sub
@@ -47,12 +50,6 @@ Partial Module ModD3d25
             vx /= vLen : vy /= vLen : vz /= vLen
         End If
 
-        ' Inverti l'asse se la direzione è negativa
-        If ux < 0 Then
-            ux = -ux : uy = -uy : uz = -uz
-            vx = -vx : vy = -vy : vz = -vz
-        End If
-
         ' Highlighting draws the lines in gold instead of the quota colour.
         Dim c As Color = If(evidenziaBordo, Color.Gold, q.Colore)
         ' Spessore delle linee
@@ -66,11 +63,11 @@ Partial Module ModD3d25
         Dim txt As String = q.TestoQuota
         ' Blank text, or text that reads as numeric zero, is replaced by the measured length with
         ' two decimals. Because the length is symmetric, the swapped order does not matter.
-        If String.IsNullOrWhiteSpace(txt) OrElse (IsNumeric(txt) AndAlso Val(txt) = 0) Then
+        If String.IsNullOrWhiteSpace(txt) OrElse (IsNumeric(txt) AndAlso CDbl(txt) = 0) Then
             txt = Distanza(q.Punto1, q.Punto2).ToString("0.00")
         End If
 
-        Dim f As Font = If(q.Carattere, New Font("Arial", 8.25))
+        Dim f As Font = If(q.Carattere, FontQuotaPredefinito)
         ' PR is the font height in world units. Example: 8.25 pt × 0.005 = 0.04125.
         Dim PR As Single = f.SizeInPoints * K_WORLD_PER_POINT  '  coeff conversioni dim font
         Dim sf As StringFormat = StringFormat.GenericTypographic
