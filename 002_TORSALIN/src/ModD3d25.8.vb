@@ -166,9 +166,6 @@ Partial Public Module ModD3d25
     Private Sub EsplodiOggettiSelezionatiCore(registraUndo As Boolean)
         Dim nuoviDraw As New HashSet(Of IOggettoDraw)
         Dim tempEsplodi As New List(Of IOggettoDraw)
-        ' Reference equality keeps every child object, even when two of them compare equal. Only
-        ' undo recording fills this set.
-        Dim oggettiComAncora As New HashSet(Of IOggettoDraw)(ReferenceEqualityComparer.Instance)
         ' Snapshot perché durante il ciclo modifico OggettiSelezionati (no foreach diretto)
         Dim nomiSetPoliedri As HashSet(Of String) = New HashSet(Of String)(
             (From o In Poliedri Select o.Descrizione),
@@ -391,7 +388,6 @@ Partial Public Module ModD3d25
                             For Each f In c.Figli
                                 If f Is Nothing Then Continue For
                                 AddModifiedAnte(f)  ' registra stato anteOp (figlio ancora col padre)
-                                oggettiComAncora.Add(f)
                             Next
                         End If
                         ' Sgancia i figli dal padre
@@ -408,7 +404,7 @@ Partial Public Module ModD3d25
                         DB_ModificaOggettiSelezionati(h)
                         ' UNDO: registra stati postOp dopo la modifica
                         If registraUndo = True Then
-                            For Each f In oggettiComAncora
+                            For Each f In c.Figli
                                 If f Is Nothing Then Continue For
                                 AddModifiedPost(f)
                             Next
