@@ -259,6 +259,8 @@ Partial Public Module ModEstendiTaglia
         Dim y As Single = P0.Y + D.Y * t
         Dim z As Single = P0.Z + D.Z * t
 
+        If Distanza(New Point3D(x, y, z), New Point3D(A.X + AB.X * u, A.Y + AB.Y * u, A.Z + AB.Z * u)) > 0.001 Then Return False
+
         If t < bestT Then
             bestT = t
             bestPoint = New Point3D(x, y, z)
