@@ -186,6 +186,7 @@ Partial Public Module ModEstendiTaglia
 
         ' 3. Trova tutti loop chiusi semplici
         For Each seg In segmenti
+            If Distanza(seg.Item1, seg.Item2) < 0.00001F Then Continue For
             Dim s1, s2 As Point3D
             If seg.Item1.X < seg.Item2.X OrElse (seg.Item1.X = seg.Item2.X AndAlso seg.Item1.Y < seg.Item2.Y OrElse seg.Item1.X = seg.Item2.X AndAlso seg.Item1.Y = seg.Item2.Y AndAlso seg.Item1.Z <= seg.Item2.Z) Then
                 s1 = seg.Item1 : s2 = seg.Item2
@@ -512,7 +513,7 @@ Partial Public Module ModEstendiTaglia
         Implements IEqualityComparer(Of PointF)
 
         ''' <summary>
-        ''' inv is used only by GetHashCode. Equals uses a fixed 0.00001 whatever eps is.
+        ''' inv does not affect the result. Equals uses a fixed 0.00001 whatever eps is, so GetHashCode returns one value for all points.
         ''' </summary>
         Private ReadOnly inv As Double
 
@@ -525,9 +526,7 @@ Partial Public Module ModEstendiTaglia
         End Function
 
         Public Overloads Function GetHashCode(p As PointF) As Integer Implements IEqualityComparer(Of PointF).GetHashCode
-            Dim hx As Integer = CInt(p.X * inv)
-            Dim hy As Integer = CInt(p.Y * inv)
-            Return hx Xor (hy << 16)
+            Return 0
         End Function
     End Class
 
@@ -614,7 +613,9 @@ Partial Public Module ModEstendiTaglia
                                     ' other than P1 is kept.
                                     Dim eps As Vector3D = vRay.Normalize() : Dim P0b = New Point3D(P1.X + eps.X * 0.0001F, P1.Y + eps.Y * 0.0001F, P1.Z + eps.Z * 0.0001F)
                                     Dim tBis = Single.PositiveInfinity : Dim pInt2 As Point3D = Nothing
-                                    If IntersectRayWithSegment3D(P0b, vRay, pA, pB, tBis, pInt2) AndAlso tBis >= 0.99999F AndAlso tBis < tMin Then
+                                    Dim hit2 = IntersectRayWithSegment3D(P0b, vRay, pA, pB, tBis, pInt2)
+                                    If hit2 Then tBis += 1.0F + CSng(0.0001F / vRay.Magnitude)
+                                    If hit2 AndAlso tBis >= 0.99999F AndAlso tBis < tMin Then
                                         If pInt2 <> P1 Then tMin = tBis : bestPoint = pInt2 : found = True
                                     End If
                                 Else
