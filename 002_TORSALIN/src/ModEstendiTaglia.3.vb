@@ -57,7 +57,8 @@ Partial Public Module ModEstendiTaglia
                 Dim p3D As Point3D = Nothing
 
                 Dim dirTaglio As Vector3D = VectorFromPoints(tagliA, tagliB)
-                If IntersectRayFacciaPoligonale(tagliA, dirTaglio, f, tMin, p3D) Then
+                If IntersectRayFacciaPoligonale(tagliA, dirTaglio, f, tMin, p3D) AndAlso
+                   p3D.DistanzaQuadrata(tagliA) <= tagliB.DistanzaQuadrata(tagliA) Then
                     cutPts.Add(p3D)
                 End If
             End If
