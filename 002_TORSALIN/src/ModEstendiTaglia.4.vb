@@ -463,6 +463,7 @@ Partial Public Module ModEstendiTaglia
                                         perimetroA.RemoveAt(K)
                                         perimetroB.RemoveAt(J1)
                                         hasUnioFilo = True
+                                        Exit For
                                     End If
                                 Next
                             Next
