@@ -19,6 +19,7 @@ Partial Public Module ModEstendiTaglia
         ' Drops a closing point that repeats the first, so a loop of 5 points whose last equals
         ' the first becomes 4.
         If Distanza(newLoop(0), newLoop.Last) < 0.00001F Then newLoop.RemoveAt(newLoop.Count - 1)
+        If newLoop.Count < 3 Then Exit Sub
 
         ' FORO PURO SOLO SE IL LOOP SELEZIONATO E' FORO
         If isForo Then
