@@ -184,10 +184,10 @@ Partial Public Module ModEstendiTaglia
 
             ' (c) Itera su ogni segmento del target
             Dim vertCount As Integer
-            ' If the last point repeats pts(0), edges run i = 0..n-2 and the duplicate is never a
-            ' start point; otherwise i runs to n-1, and the edge from pts(n-1) back to pts(0) is
-            ' also tested, whatever the origin type.
-            If (pts(0) = pts(n - 1)) Then
+            ' If the last point repeats pts(0), or the origin is a Linea, Polilinea or Arco, edges
+            ' run i = 0..n-2 and pts(n-1) is never a start point; otherwise i runs to n-1, and the
+            ' edge from pts(n-1) back to pts(0) is also tested.
+            If (pts(0) = pts(n - 1)) OrElse Not IsAperto Then
                 vertCount = n - 2
             Else
                 vertCount = n - 1
@@ -206,10 +206,10 @@ Partial Public Module ModEstendiTaglia
 
                 ' I(b) Segmento già giacente sul piano (entrambi i dist ≈ 0)
                 If Math.Abs(dA) <= 0.00001F AndAlso Math.Abs(dB) <= 0.00001F Then
-                    ' On the edge that wraps to pts(0), j is 0 and Lcum(0) is 0, so pB is recorded
-                    ' at the start of the target, not at its end.
+                    ' pB is recorded at Lcum(i) plus the edge length, so on the edge that wraps to
+                    ' pts(0) it lies at the end of the target, not at its start.
                     Append(Lcum(i), pA)
-                    Append(Lcum(j), pB)
+                    Append(Lcum(i) + ModD3d25.Distanza(pA, pB), pB)
                     Continue For
                 End If
 
