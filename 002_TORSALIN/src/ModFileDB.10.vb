@@ -64,6 +64,7 @@ Partial Public Module ModFileDB
             ' FontStyle is a flag set, so combinations travel as one integer: Bold (1) plus Italic
             ' (2) is stored as 3 and cast back to both flags.
             cmd.Parameters.AddWithValue("@FontStyle", CInt(fontToSave.Style))
+            If q.Carattere Is Nothing Then fontToSave.Dispose()
             cmd.Parameters.AddWithValue("@ZOrder", q.ZOrder)
             ' Hide is stored as 0 or 1. DB_LeggiQuota turns any non-zero value back into True.
             cmd.Parameters.AddWithValue("@Hide", If(q.Hide, 1, 0))
@@ -321,8 +322,8 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@ColLati", ModD3d25.ColorToString(cubo.ColoreRifObj))
 
             ' Altri campi
-            cmd.Parameters.AddWithValue("@Camp", cubo.Campitura)
-            cmd.Parameters.AddWithValue("@Img", cubo.Immagine)
+            cmd.Parameters.AddWithValue("@Camp", If(cubo.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Img", If(cubo.Immagine, ""))
 
             ' Flag (bool -> int)
             cmd.Parameters.AddWithValue("@MostraNasc", If(cubo.MostraFacceNascoste, 1, 0))
@@ -497,8 +498,8 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@Colore", ModD3d25.ColorToString(sfera.ColoreRifObj))
 
             ' Altri campi
-            cmd.Parameters.AddWithValue("@Campitura", sfera.Campitura)
-            cmd.Parameters.AddWithValue("@Immagine", sfera.Immagine)
+            cmd.Parameters.AddWithValue("@Campitura", If(sfera.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Immagine", If(sfera.Immagine, ""))
 
             ' Flag (bool -> int)
             cmd.Parameters.AddWithValue("@MostraNasc", If(sfera.MostraFacceNascoste, 1, 0))
