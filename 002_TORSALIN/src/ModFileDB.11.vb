@@ -43,8 +43,8 @@ Partial Public Module ModFileDB
             ' The side colour lives in ColoreRifObj but is stored in the ColoreLati column.
             ' DB_LeggiCilindro must read the same column back.
             cmd.Parameters.AddWithValue("@ColLati", ColorToString(cilindro.ColoreRifObj))
-            cmd.Parameters.AddWithValue("@Camp", cilindro.Campitura)
-            cmd.Parameters.AddWithValue("@Img", cilindro.Immagine)
+            cmd.Parameters.AddWithValue("@Camp", If(cilindro.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Img", If(cilindro.Immagine, ""))
             ' Booleans are stored as 1/0. Reads treat any non-zero value as True, so True -> 1 ->
             ' True.
             cmd.Parameters.AddWithValue("@MostraNasc", If(cilindro.MostraFacceNascoste, 1, 0))
@@ -202,10 +202,10 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@Angolo", Piramide.Angolo)
             cmd.Parameters.AddWithValue("@ColBase", ColorToString(Piramide.ColoreBase))
             cmd.Parameters.AddWithValue("@ColLati", ColorToString(Piramide.ColoreRifObj))
-            ' Unlike DB_AggiungiPiramide, Campitura and Immagine are passed as they are, with no
-            ' "" substitute for Nothing.
-            cmd.Parameters.AddWithValue("@Campitura", Piramide.Campitura)
-            cmd.Parameters.AddWithValue("@Immagine", Piramide.Immagine)
+            ' As in DB_AggiungiPiramide, Campitura and Immagine are stored as "" when they are
+            ' Nothing.
+            cmd.Parameters.AddWithValue("@Campitura", If(Piramide.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Immagine", If(Piramide.Immagine, ""))
             cmd.Parameters.AddWithValue("@MostraNasc", If(Piramide.MostraFacceNascoste, 1, 0))
             cmd.Parameters.AddWithValue("@ZOrder", Piramide.ZOrder)
             cmd.Parameters.AddWithValue("@Hide", If(Piramide.Hide, 1, 0))
@@ -325,8 +325,8 @@ Partial Public Module ModFileDB
     End Sub
 
     ''' <summary>
-    ''' Overwrites the cone row whose ID equals Cono.ID. Campitura and Immagine go in unchanged,
-    ''' without the "" substitution the insert applies.
+    ''' Overwrites the cone row whose ID equals Cono.ID. Campitura and Immagine get the same ""
+    ''' substitution for Nothing that the insert applies.
     ''' </summary>
     Public Sub DB_ModificaCono(Cono As Cono, Optional trans As SQLiteTransaction = Nothing)
 
@@ -353,8 +353,8 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@Raggio", Cono.Raggio)
             cmd.Parameters.AddWithValue("@ColBase", ColorToString(Cono.ColoreBase))
             cmd.Parameters.AddWithValue("@ColLat", ColorToString(Cono.ColoreRifObj))
-            cmd.Parameters.AddWithValue("@Campitura", Cono.Campitura)
-            cmd.Parameters.AddWithValue("@Immagine", Cono.Immagine)
+            cmd.Parameters.AddWithValue("@Campitura", If(Cono.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Immagine", If(Cono.Immagine, ""))
             cmd.Parameters.AddWithValue("@MostraNasc", If(Cono.MostraFacceNascoste, 1, 0))
             cmd.Parameters.AddWithValue("@DisegnaLC", If(Cono.DisegnaLineeCostruzione, 1, 0))
             cmd.Parameters.AddWithValue("@ZOrder", Cono.ZOrder)
@@ -518,8 +518,8 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@ColInf", ColorToString(parallelepipedo.ColoreBaseInferiore))
             cmd.Parameters.AddWithValue("@ColSup", ColorToString(parallelepipedo.ColoreBaseSuperiore))
             cmd.Parameters.AddWithValue("@ColLati", ColorToString(parallelepipedo.ColoreRifObj))
-            cmd.Parameters.AddWithValue("@Camp", parallelepipedo.Campitura)
-            cmd.Parameters.AddWithValue("@Img", parallelepipedo.Immagine)
+            cmd.Parameters.AddWithValue("@Camp", If(parallelepipedo.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Img", If(parallelepipedo.Immagine, ""))
             cmd.Parameters.AddWithValue("@MostraNasc", If(parallelepipedo.MostraFacceNascoste, 1, 0))
             cmd.Parameters.AddWithValue("@ZOrder", parallelepipedo.ZOrder)
             cmd.Parameters.AddWithValue("@Hide", If(parallelepipedo.Hide, 1, 0))
