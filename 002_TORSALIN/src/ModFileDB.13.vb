@@ -580,7 +580,7 @@ Partial Public Module ModFileDB
         Dim nome As String = If(String.IsNullOrWhiteSpace(baseName), "Oggetto Composto", baseName)
         While OggettiComposti.Any(Function(oc) oc.Descrizione = nome)
             idx += 1
-            nome = baseName & " - Import " & idx.ToString
+            nome = If(String.IsNullOrWhiteSpace(baseName), "Oggetto Composto", baseName) & " - Import " & idx.ToString
             If idx > 200 Then
                 Exit While
             End If
