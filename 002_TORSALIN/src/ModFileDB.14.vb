@@ -102,7 +102,7 @@ Partial Public Module ModFileDB
     End Sub
 
     Public Sub EliminaFigli(IdPadre As Integer, Optional trans As SQLiteTransaction = Nothing)
-        Dim tabelle As String() = {"Linee", "Polilinee", "Curve", "Cerchi", "Archi", "Superfici", "Cubi", "Sfere", "Cilindri", "Parallelepipedi", "Piramidi", "Coni", "Poliedri"}
+        Dim tabelle As String() = {"Linee", "Polilinee", "Curve", "Cerchi", "Archi", "Superfici", "Testi", "Immagini", "Quote", "Cubi", "Sfere", "Cilindri", "Parallelepipedi", "Piramidi", "Coni", "Poliedri"}
 
         For Each tabella As String In tabelle
             ' Table names cannot be parameters, so each one is taken from the list above and
