@@ -507,30 +507,24 @@ Partial Public Module ModFileDB
 
 #End Region
     ''' <summary>
-    ''' Writes each object as a new top-level row in one write transaction opened with raw SQL. A
+    ''' Writes each object as a new top-level row in one write transaction. A
     ''' Nothing entry is ignored by the callee's null check.
     ''' </summary>
     Public Sub DB_CopiaOggettiSelezionati(Oggetti As IEnumerable(Of IOggettoDraw))
-        ' BEGIN IMMEDIATE takes SQLite's write lock at the start, so a competing writer makes this
-        ' fail before anything is written rather than midway.
-        Using cmdBegin As New SQLiteCommand("BEGIN IMMEDIATE", ModFileDB.cnn)
-            cmdBegin.ExecuteNonQuery()
-        End Using
+        ' BeginTransaction issues BEGIN IMMEDIATE, which takes SQLite's write lock at the start, so
+        ' a competing writer makes this fail before anything is written rather than midway.
+        Dim trans As SQLiteTransaction = ModFileDB.cnn.BeginTransaction()
         Try
 
             For Each Ogg In Oggetti
                 ' forceID -1 gives each top-level object a new row instead of reusing its ID.
-                DB_AggiungiOggetto(Ogg, -1)
+                DB_AggiungiOggetto(Ogg, trans, -1)
             Next
-            Using cmdCommit As New SQLiteCommand("COMMIT", ModFileDB.cnn)
-                cmdCommit.ExecuteNonQuery()
-            End Using
+            trans.Commit()
         Catch ex As Exception
             ' Rolls back before the bare Throw, which keeps the original exception and its stack
             ' trace.
-            Using cmdRollback As New SQLiteCommand("ROLLBACK", ModFileDB.cnn)
-                cmdRollback.ExecuteNonQuery()
-            End Using
+            trans.Rollback()
             Throw
         End Try
 
