@@ -113,6 +113,7 @@ Partial Public Module ModFileDB
 
     Public Function CleanDB() As Integer
         Dim nRemoved As Integer = 0
+        Dim annulla As New List(Of Action)
         Dim i As Integer = 0
         ' Apri transazione unica per tutto il blocco (molto più veloce)
         Using tr As SQLiteTransaction = cnn.BeginTransaction()
@@ -141,6 +142,7 @@ Partial Public Module ModFileDB
 
                             ' Rimuovi dalla collection (usa deleteobject se vuoi), qua rimuovo diretto
                             Linee.RemoveAt(j)
+                            annulla.Add(Reinserisci(Linee, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -157,6 +159,7 @@ Partial Public Module ModFileDB
                         If PuntiUguali(a.Punti, b.Punti) Then
                             DeleteById("Polilinee", b.ID, tr)
                             Polilinee.RemoveAt(j)
+                            annulla.Add(Reinserisci(Polilinee, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -178,6 +181,7 @@ Partial Public Module ModFileDB
                            a.TipoCurva = b.TipoCurva AndAlso a.Parametri = b.Parametri Then
                             DeleteById("Curve", b.ID, tr)
                             Curve.RemoveAt(j)
+                            annulla.Add(Reinserisci(Curve, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -197,6 +201,7 @@ Partial Public Module ModFileDB
                             ' reaches the same table as Superfici.
                             DeleteById("superfici", b.ID, tr)
                             Superfici.RemoveAt(j)
+                            annulla.Add(Reinserisci(Superfici, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -217,6 +222,7 @@ Partial Public Module ModFileDB
                            a.Gamma = b.Gamma Then
                             DeleteById("Cerchi", b.ID, tr)
                             Cerchi.RemoveAt(j)
+                            annulla.Add(Reinserisci(Cerchi, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -237,6 +243,7 @@ Partial Public Module ModFileDB
                                (PuntoUguale(a.PuntoInizio, b.PuntoFine, 0.00001) AndAlso PuntoUguale(a.PuntoFine, b.PuntoInizio, 0.00001)) Then
                                 DeleteById("Archi", b.ID, tr)
                                 Archi.RemoveAt(j)
+                                annulla.Add(Reinserisci(Archi, j, b))
                                 nRemoved += 1
                             End If
                         End If
@@ -260,6 +267,7 @@ Partial Public Module ModFileDB
                         a.Interlinea = b.Interlinea Then
                             DeleteById("Testi", b.ID, tr)
                             Testi.RemoveAt(j)
+                            annulla.Add(Reinserisci(Testi, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -285,6 +293,7 @@ Partial Public Module ModFileDB
                         a.Gamma = b.Gamma Then
                             DeleteById("Immagini", b.ID, tr)
                             Immagini.RemoveAt(j)
+                            annulla.Add(Reinserisci(Immagini, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -302,6 +311,7 @@ Partial Public Module ModFileDB
                            (PuntoUguale(a.Punto1, b.Punto2, 0.00001) AndAlso PuntoUguale(a.Punto2, b.Punto1, 0.00001)) Then
                             DeleteById("Quote", b.ID, tr)
                             Quote.RemoveAt(j)
+                            annulla.Add(Reinserisci(Quote, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -322,6 +332,7 @@ Partial Public Module ModFileDB
                         a.Gamma = b.Gamma Then
                             DeleteById("Cubi", b.ID, tr)
                             Cubi.RemoveAt(j)
+                            annulla.Add(Reinserisci(Cubi, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -339,6 +350,7 @@ Partial Public Module ModFileDB
                         a.Raggio = b.Raggio Then
                             DeleteById("Sfere", b.ID, tr)
                             Sfere.RemoveAt(j)
+                            annulla.Add(Reinserisci(Sfere, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -359,6 +371,7 @@ Partial Public Module ModFileDB
                             If a.Raggio = b.Raggio Then
                                 DeleteById("Cilindri", b.ID, tr)
                                 Cilindri.RemoveAt(j)
+                                annulla.Add(Reinserisci(Cilindri, j, b))
                                 nRemoved += 1
                             End If
                         End If
@@ -379,6 +392,7 @@ Partial Public Module ModFileDB
                         a.Angolo = b.Angolo Then
                             DeleteById("Piramidi", b.ID, tr)
                             Piramidi.RemoveAt(j)
+                            annulla.Add(Reinserisci(Piramidi, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -397,6 +411,7 @@ Partial Public Module ModFileDB
                         a.Raggio = b.Raggio Then
                             DeleteById("Coni", b.ID, tr)
                             Coni.RemoveAt(j)
+                            annulla.Add(Reinserisci(Coni, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -419,6 +434,7 @@ Partial Public Module ModFileDB
                         a.Gamma = b.Gamma Then
                             DeleteById("Parallelepipedi", b.ID, tr)
                             Parallelepipedi.RemoveAt(j)
+                            annulla.Add(Reinserisci(Parallelepipedi, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -442,6 +458,7 @@ Partial Public Module ModFileDB
                            a.Gamma = b.Gamma Then
                             DeleteById("Poliedri", b.ID, tr)
                             Poliedri.RemoveAt(j)
+                            annulla.Add(Reinserisci(Poliedri, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -464,6 +481,7 @@ Partial Public Module ModFileDB
                        a.Gamma = b.Gamma Then
                             DeleteById("OggettiComposti", b.ID, tr)
                             OggettiComposti.RemoveAt(j)
+                            annulla.Add(Reinserisci(OggettiComposti, j, b))
                             nRemoved += 1
                         End If
                     Next
@@ -471,9 +489,13 @@ Partial Public Module ModFileDB
                 End While
                 tr.Commit()
             Catch ex As Exception
-                ' A failure rolls back the store and shows a message box. The exception is not
-                ' rethrown, and the function still returns nRemoved.
+                ' A failure rolls back the store, puts the removed items back in the in-memory lists
+                ' and shows a message box. The exception is not rethrown, and the function returns 0.
                 tr.Rollback()
+                For k = annulla.Count - 1 To 0 Step -1
+                    annulla(k)()
+                Next
+                nRemoved = 0
                 MsgBox("Errore: " & ex.Message, vbCritical, "Clean Database")
             End Try
         End Using
@@ -491,6 +513,12 @@ Partial Public Module ModFileDB
             cmd.ExecuteNonQuery()
         End Using
     End Sub
+    ''' <summary>
+    ''' Returns an action that puts item back at position pos of lista.
+    ''' </summary>
+    Private Function Reinserisci(Of T)(lista As IList(Of T), pos As Integer, item As T) As Action
+        Return Sub() lista.Insert(pos, item)
+    End Function
     ''' <summary>
     ''' The tolerance is absolute and applied per axis, with the bound included. (0,0,0) and
     ''' (0.00001,0,0) are equal. This test is not transitive: A may equal B and B equal C while A
