@@ -118,9 +118,9 @@ Partial Public Module ModFileDB
         ' Only a positive ID is accepted. An ID with no matching row is not reported: the UPDATE
         ' affects no rows and its count is discarded.
         If superficie.ID <= 0 Then Throw New InvalidOperationException("DB_ModificaSuperficie: ID non valido.")
-        ' Vincolo minimo: >= 3 vertici esterni
-        If superficie.Vertici Is Nothing OrElse superficie.Vertici.Count < 3 Then
-            Throw New InvalidOperationException("Impossibile salvare una superficie con meno di 3 vertici.")
+        ' Vincolo minimo: >= 2 vertici esterni
+        If superficie.Vertici Is Nothing OrElse superficie.Vertici.Count < 2 Then
+            Throw New InvalidOperationException("Impossibile salvare una superficie con meno di 2 vertici.")
         End If
         If superficie.VerticiInt Is Nothing Then superficie.VerticiInt = New List(Of Point3D)()
         ' MODIFICA: Aggiorniamo tutti i campi della superficie
