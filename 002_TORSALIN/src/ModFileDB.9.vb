@@ -88,6 +88,7 @@ Partial Public Module ModFileDB
             ' FontStyle is a flag set saved as its integer value, so combined styles survive: Bold
             ' (1) plus Italic (2) is saved as 3 and cast back to the same flags when read.
             cmd.Parameters.AddWithValue("@FontStyle", CInt(f.Style))
+            If t.Carattere Is Nothing Then f.Dispose()
             cmd.Parameters.AddWithValue("@Colore", ColorToString(t.Colore))
             ' Booleans are saved as 1 or 0. The readers treat any nonzero value as True.
             cmd.Parameters.AddWithValue("@SfondoOpaco", If(t.SfondoOpaco, 1, 0))
@@ -139,6 +140,7 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@FontName", f.Name)
             cmd.Parameters.AddWithValue("@FontSize", f.SizeInPoints)
             cmd.Parameters.AddWithValue("@FontStyle", CInt(f.Style))
+            If t.Carattere Is Nothing Then f.Dispose()
             cmd.Parameters.AddWithValue("@Colore", ColorToString(t.Colore))
             cmd.Parameters.AddWithValue("@SfondoOpaco", If(t.SfondoOpaco, 1, 0))
             cmd.Parameters.AddWithValue("@ColoreSfondo", ColorToString(t.ColoreSfondo))
@@ -300,7 +302,7 @@ Partial Public Module ModFileDB
             If trans IsNot Nothing Then cmd.Transaction = trans
 
             cmd.Parameters.AddWithValue("@IdOggettoPadre", img.IdOggettoPadre)
-            cmd.Parameters.AddWithValue("@NomeFile", img.NomeFile)
+            cmd.Parameters.AddWithValue("@NomeFile", If(img.NomeFile, ""))
             cmd.Parameters.AddWithValue("@PosX", img.Posizione.X)
             cmd.Parameters.AddWithValue("@PosY", img.Posizione.Y)
             cmd.Parameters.AddWithValue("@PosZ", img.Posizione.Z)
@@ -312,7 +314,7 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@ScalaX", img.ScalaX)
             cmd.Parameters.AddWithValue("@ScalaY", img.ScalaY)
             cmd.Parameters.AddWithValue("@AngTrama", img.AngTrama)
-            cmd.Parameters.AddWithValue("@Layout", img.Layout)
+            cmd.Parameters.AddWithValue("@Layout", If(img.Layout, ""))
             cmd.Parameters.AddWithValue("@ZOrder", img.ZOrder)
             cmd.Parameters.AddWithValue("@Hide", If(img.Hide, 1, 0))
             cmd.Parameters.AddWithValue("@ID", img.ID)
@@ -408,6 +410,7 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@FontName", f.Name)
             cmd.Parameters.AddWithValue("@FontSize", f.SizeInPoints)
             cmd.Parameters.AddWithValue("@FontStyle", CInt(f.Style))
+            If q.Carattere Is Nothing Then f.Dispose()
             cmd.Parameters.AddWithValue("@ZOrder", q.ZOrder)
             cmd.Parameters.AddWithValue("@Hide", If(q.Hide, 1, 0))
             cmd.ExecuteNonQuery()
