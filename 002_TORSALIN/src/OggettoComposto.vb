@@ -171,11 +171,23 @@ Public Class OggettoComposto
 
         Dim tempFaces As List(Of Faccia3D) = New List(Of Faccia3D)()
         For Each ogg In Me.Figli
-            ' Faces from a nested composite are added as returned. This object's angles are
-            ' applied only to faces of non-composite children.
+            ' Faces from a nested composite are also turned by this object's angles, so the
+            ' whole assembly rotates together.
             If TypeOf ogg Is OggettoComposto Then
                 tempFaces = ogg.GeneraFacce()
                 For Each f In tempFaces
+                    If f.Punti3D IsNot Nothing AndAlso f.Punti3D.Length > 0 Then
+                        Dim ptsRot(f.Punti3D.Length - 1) As Point3D
+                        For i As Integer = 0 To f.Punti3D.Length - 1
+                            Dim p3 = f.Punti3D(i)
+                            Dim rp As Point3D = ModD3d25.Ruota3Dlocale(
+                            New Point3D(p3.X - Me.Centro.X, p3.Y - Me.Centro.Y, p3.Z - Me.Centro.Z),
+                            Me.Alfa, Me.Beta, Me.Gamma)
+                            ptsRot(i) = New Point3D(rp.X + Me.Centro.X, rp.Y + Me.Centro.Y, rp.Z + Me.Centro.Z)
+                        Next
+                        f.Punti3D = ptsRot
+                        f.MediaZ = CSng(ptsRot.Average(Function(pp) pp.Z))
+                    End If
                     massa.Add(f)
                 Next
             Else
