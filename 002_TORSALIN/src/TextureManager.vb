@@ -56,7 +56,7 @@ Public Module TextureManager
             System.Drawing.Imaging.PixelFormat.Format32bppPArgb
         )
                 Using g As Graphics = Graphics.FromImage(bmp)
-                    g.DrawImageUnscaled(baseImg, 0, 0)
+                    g.DrawImage(baseImg, 0, 0, baseImg.Width, baseImg.Height)
                 End Using
                 ' Salva tutto in cache qui dentro:
                 SyncLock ImgCache
