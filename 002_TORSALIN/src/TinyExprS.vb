@@ -153,11 +153,11 @@ Public Class TinyExprS
         While i < n
             Dim ch = s(i)
             If Char.IsWhiteSpace(ch) Then i += 1 : Continue While
-            ' A sign is folded into the number only at the start or after an operator, '(' or ',',
-            ' and only when a digit or '.' follows. Otherwise + and - fall through to the operator
-            ' branch.
+            ' A plus sign is folded into the number only at the start or after an operator, '(' or
+            ' ',', and only when a digit or '.' follows. Otherwise + and - fall through to the
+            ' operator branch.
             If Char.IsDigit(ch) OrElse ch = "."c OrElse
-               ((ch = "+"c OrElse ch = "-"c) AndAlso (prev Is Nothing OrElse
+               (ch = "+"c AndAlso (prev Is Nothing OrElse
                  prev = TokType.Op OrElse prev = TokType.LParen OrElse prev = TokType.Comma) AndAlso
                (i + 1) < n AndAlso (Char.IsDigit(s(i + 1)) OrElse s(i + 1) = "."c)) Then
 
@@ -307,7 +307,8 @@ Public Class TinyExprS
         ' No preprocessing happens here, so 2s returns False even though Expression would accept
         ' it.
         Dim dummy As String = Nothing
-        Return ValidateExpr(expr, dummy)
+        Dim te As TinyExprS = Nothing
+        Return TryExpression(expr, te, dummy, False)
     End Function
 
     ''' <summary>
@@ -382,7 +383,7 @@ Public Class TinyExprS
         End If
 
         ' 5b) s seguita direttamente da cifra o '(' → es: s2, s(s+1)
-        If System.Text.RegularExpressions.Regex.IsMatch(e, "(?i)(?<=\bs\b)\s*(?=(\d|\())") Then
+        If System.Text.RegularExpressions.Regex.IsMatch(e, "(?i)(?<=\bs)\s*(?=(\d|\())") Then
             err = "Manca '*' prima di '(' o di un numero. Esempi: s*(s+1), s*2."
             Return False
         End If
@@ -442,7 +443,7 @@ Public Class TinyExprS
         ' - s seguita da cifra      →  s*2
         ' - s seguita da '('       →  s*(…)
         e = System.Text.RegularExpressions.Regex.Replace(
-            e, "(?i)(?<=\bs\b)\s*(?=(\d|\())", "*")
+            e, "(?i)(?<=\bs)\s*(?=(\d|\())", "*")
         ' 1c) ')' seguita da cifra o '('   →  (…)*2,  (…)*(…)
         e = System.Text.RegularExpressions.Regex.Replace(
             e, "(?<=\))\s*(?=(\d|\())", "*")
