@@ -282,12 +282,14 @@ Public Class FrmPoliedro
                     ' Deletion runs the generic "Cancella" command on a selection holding only
                     ' this object, and the command description is put back afterwards.
                     Dim cmd As String = ComandoDisegno.Descr
-                    Dim sels As HashSet(Of IOggettoDraw) = OggettiSelezionati
+                    Dim sels As New List(Of IOggettoDraw)(OggettiSelezionati)
                     ComandoDisegno.Descr = "Cancella"
                     OggettiSelezionati.Clear()
                     OggettiSelezionati.Add(Oggetto)
                     EseguiComando(False)
-                    OggettiSelezionati = sels
+                    For Each o In sels
+                        If o IsNot Oggetto Then OggettiSelezionati.Add(o)
+                    Next
                     ComandoDisegno.Descr = cmd
                 Else
                     BeginRigo("Elimina Poliedro")
@@ -303,12 +305,14 @@ Public Class FrmPoliedro
                         AddDeletedAnte(Oggetto)
                     End If
                     Dim cmd As String = ComandoDisegno.Descr
-                    Dim sels As HashSet(Of IOggettoDraw) = OggettiSelezionati
+                    Dim sels As New List(Of IOggettoDraw)(OggettiSelezionati)
                     ComandoDisegno.Descr = "Cancella"
                     OggettiSelezionati.Clear()
                     OggettiSelezionati.Add(Oggetto)
                     EseguiComando(False)
-                    OggettiSelezionati = sels
+                    For Each o In sels
+                        If o IsNot Oggetto Then OggettiSelezionati.Add(o)
+                    Next
                     ComandoDisegno.Descr = cmd
                 End If
             Case Else
