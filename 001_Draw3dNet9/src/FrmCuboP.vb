@@ -457,13 +457,10 @@ Public Class FrmCuboP
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If Not OpenFileDialog1.FileName = "" Then
             'copia l'immagine nella directory delle immagini
-            On Error Resume Next
-            My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage + OpenFileDialog1.SafeFileName, True)
-            On Error GoTo 0
+            If CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
     End Sub
 

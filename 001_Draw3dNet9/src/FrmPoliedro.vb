@@ -995,14 +995,11 @@ Public Class FrmPoliedro
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog()
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> "" Then
-            On Error Resume Next
             ' Only the bare file name is stored, so the chosen file is copied into DirFileImage,
-            ' overwriting any file of the same name. Copy errors are ignored.
-            My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage + OpenFileDialog1.SafeFileName, True)
-            On Error GoTo 0
+            ' overwriting any file of the same name.
+            If CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
 
     End Sub
