@@ -67,8 +67,8 @@ Partial Module ModDraw3D
                         If n < OggettiSelezionati.Count - 1 Then Valori &= "; "
                         If n = OggettiSelezionati.Count - 1 Then Valori &= ")"
                         ' The list is cut off after seven entries (n = 0..6), followed by "...".
-                        If n > 5 Then
-                            Valori &= "..." : Exit For
+                        If n > 5 AndAlso n < OggettiSelezionati.Count - 1 Then
+                            Valori &= "...)" : Exit For
                         End If
                     Next
 
