@@ -394,4 +394,32 @@ Public Class FinestraTests
         Assert.Equal(30, DCglobale.angRotZ, 3)
         Assert.Equal("30", f.TxtAngZ.Text)
     End Sub
+
+    <Fact>
+    Public Sub UnAngoloScrittoNellaCasellaGiraIlDisegnoAttornoAlCentroDellaVista()
+        f.TShome.PerformClick()
+        Try
+            DCglobale.X0 += 120 : DCglobale.Y0 += 60       ' dopo uno spostamento l'origine non è al centro
+            Dim centro = InvertiCoordinate(f.PictureBox1.Width / 2, f.PictureBox1.Height / 2)
+            f.TxtAngZ.Text = "45"
+            Assert.Equal(45, DCglobale.angRotZ, 3)
+            Dim q = DCglobale.WorldToScreen(centro)
+            Assert.Equal(f.PictureBox1.Width / 2, q.X, 1)
+            Assert.Equal(f.PictureBox1.Height / 2, q.Y, 1)
+        Finally
+            f.TShome.PerformClick()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub InvioAlSecondoPassoDelleProprietaApreLaSchedaSenzaAltriMessaggi()
+        AggiungiCubo()
+        f.TSproprieta.PerformClick()
+        Seleziona()
+        ClicDestro()
+        Scrivi("")          ' Invio: si apre la scheda del cubo, che la guardia chiude
+        Attendi(Function() False, 1000)
+        Assert.Equal("FrmCuboP", Assert.Single(dialoghi).Split(" "c)(0))
+        dialoghi.Clear()
+    End Sub
 End Class
