@@ -66,17 +66,13 @@ Public Class Quota
         Dim u As New Vector3D(dx / len, dy / len, dz / len)
         Dim v As New Vector3D(-u.Y, u.X, 0)
         If v.Length() < 0.0001 Then v = New Vector3D(0, 1, 0) Else v = v.Normalize()
-        If u.X < 0 Then
-            u = -u
-            v = -v
-        End If
 
         ' Unità dei simboli: metà della Dimensione (minimo 0.01)
         Dim UU As Double = If(Dimensione > 0.01F, 0.5 * Dimensione, 0.01)
 
         ' Testo e sua larghezza in unità del modello
         Dim txt As String = TestoQuota
-        If String.IsNullOrWhiteSpace(txt) OrElse (IsNumeric(txt) AndAlso Val(txt) = 0) Then
+        If String.IsNullOrWhiteSpace(txt) OrElse (IsNumeric(txt) AndAlso CDbl(txt) = 0) Then
             txt = len.ToString("0.00")
         End If
         Dim f As Font = If(Carattere, New Font("Arial", 8.25F, FontStyle.Regular, GraphicsUnit.Point))
