@@ -1069,9 +1069,10 @@ Partial Module ModDraw3D
                     Application.DoEvents()
 
                     Dim buff = CopiaNegliAppunti(OggettiSelezionati)
-                    ' An empty buffer skips the clipboard and the history line. Exit Try still
-                    ' runs the Finally, and the command is cleared after it.
-                    If buff = "" Then Exit Try
+                    ' A buffer without the "Oggetto:" marker (empty, or the error message) skips the
+                    ' clipboard and the history line. Exit Try still runs the Finally, and the command is
+                    ' cleared after it.
+                    If Not buff.Contains("Oggetto:") Then Exit Try
 
                     Clipboard.SetText(buff, TextDataFormat.UnicodeText) 'aggiornamento sistema Windows
                     ' Counts copied objects by splitting on the "Oggetto:" marker. Three markers
