@@ -422,4 +422,39 @@ Public Class FinestraTests
         Assert.Equal("FrmCuboP", Assert.Single(dialoghi).Split(" "c)(0))
         dialoghi.Clear()
     End Sub
+
+    <Fact>
+    Public Sub EstendiVersoUnaLineaSghembaNonAllungaLaLinea()
+        Dim a = Linea("0;0;0", "5;0;0")
+        Linea("10;-5;3", "10;5;3")                  ' passa sopra la retta di a, senza incontrarla
+        f.AltoToolStripMenuItem.PerformClick()
+        Try
+            ZoomTutto()
+            f.TSestendi.PerformClick()
+            Clic(9, 2, 3) : Clic(11, 6, 3)
+            ClicDestro()
+            Clic(4, -1, 0) : Clic(6, 1, 0)
+            Assert.Equal(5, a.Punto2.X, 4)
+        Finally
+            f.TShome.PerformClick()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TagliaConUnCuboOltreLaFineDellaLineaNonLaAllunga()
+        Dim a = Linea("0;0;0", "5;0;0")
+        Dim c As New Cubo With {.Posizione = New Point3D(10, -2, -2), .Lato = 4}
+        Cubi.Add(c) : DB_AggiungiOggetto(c) : ModDraw3D.refreshDraw()
+        f.AltoToolStripMenuItem.PerformClick()
+        Try
+            ZoomTutto()
+            f.TStaglia.PerformClick()
+            Clic(9, -3, 0) : Clic(15, 3, 0)         ' il cubo, da x = 10 a 14
+            ClicDestro()
+            Clic(3.8, -1, 0) : Clic(4.6, 1, 0)
+            Assert.True(a.Punto1.X <= 5 AndAlso a.Punto2.X <= 5, $"{a.Punto1.X} → {a.Punto2.X}")
+        Finally
+            f.TShome.PerformClick()
+        End Try
+    End Sub
 End Class

@@ -246,4 +246,21 @@ Public Class LibreriaTests
         IO.File.Delete(file)
     End Sub
 
+    <Fact>
+    Public Sub SpecchioDiUnCompostoSelezionatoColSuoFiglioLoSpecchiaUnaVolta()
+        NuovoProgetto()
+        Dim l As New Linea With {.Punto1 = New Point3D(1, 0, 0), .Punto2 = New Point3D(2, 0, 0)}
+        Linee.Add(l) : DB_AggiungiLinea(l, -1, Nothing)
+        Dim oc As New OggettoComposto With {.Descrizione = "gruppo"}
+        oc.Figli.Add(l)
+        DB_AggiungiOggettoComposto(oc, -1, Nothing)
+        l.IdOggettoPadre = oc.ID
+        DB_ModificaOggetto(l)
+        OggettiComposti.Add(oc)
+
+        ' una finestra di selezione prende il composto e il figlio; lo specchio è l'asse Y
+        SpecchiaOggettiSelezionati(New HashSet(Of IOggettoDraw) From {oc, l}, New Point3D(0, -1, 0), New Point3D(0, 1, 0), True)
+        Assert.Equal(-1, l.Punto1.X, 4)
+        Assert.Equal(-2, l.Punto2.X, 4)
+    End Sub
 End Class

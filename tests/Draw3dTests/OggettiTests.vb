@@ -222,4 +222,51 @@ Public Class OggettiTests
             IO.File.Delete(file)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub UnaQuotaInVistaGirataHaLeFrecceVersoIlCentroEMostraIlSuoTesto()
+        ' Vista girata di 180° attorno a Z: l'estremo (10;0;0) sta a sinistra sullo schermo
+        Dim dc As New DrawContext With {.X0 = 400, .Y0 = 300, .percZoom = 20, .angRotZ = 180}
+        Dim disegna = Function(testo As String) As Bitmap
+                          Dim bmp As New Bitmap(800, 600)
+                          Using g = Graphics.FromImage(bmp)
+                              g.Clear(Color.White)
+                              dc.Output = g
+                              DisegnaQuota(New Quota With {.Punto1 = New Point3D(0, 0, 0), .Punto2 = New Point3D(10, 0, 0), .Stile = "Freccia Chiusa",
+                                                           .Dimensione = 2, .Colore = Color.Black, .TestoQuota = testo, .Carattere = New Font("Arial", 400)}, dc)
+                          End Using
+                          Return bmp
+                      End Function
+        Dim bianco = Color.White.ToArgb()
+        Using conLunghezza = disegna(""), conTesto = disegna("0,5")
+            Dim p = dc.WorldToScreen(New Point3D(10, 0, 0))
+            Assert.NotEqual(bianco, conLunghezza.GetPixel(CInt(p.X) + 12, CInt(p.Y) + 3).ToArgb())   ' la punta dentro la quota
+            Assert.Equal(bianco, conLunghezza.GetPixel(CInt(p.X) - 12, CInt(p.Y) + 3).ToArgb())
+            ' "0,5" è il testo scritto, non lo zero che fa mostrare la lunghezza misurata
+            Dim m = dc.WorldToScreen(New Point3D(5, 0, 0))
+            Dim diversi = From x In Enumerable.Range(CInt(m.X) - 100, 200) From y In Enumerable.Range(CInt(m.Y) - 80, 100)
+                          Where conLunghezza.GetPixel(x, y) <> conTesto.GetPixel(x, y)
+            Assert.NotEmpty(diversi)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnArcoDiMezzoGiroInclinatoPassaPerISuoiEstremi()
+        Dim a As New Arco With {.Centro = New Point3D(0, 0, 0), .PuntoInizio = New Point3D(1, 0, 1), .PuntoFine = New Point3D(-1, 0, -1)}
+        Dim p = a.Perimetro3D(8)
+        UgualePunto(1, 0, 1, p(0))
+        UgualePunto(-1, 0, -1, p(8))
+    End Sub
+
+    <Fact>
+    Public Sub UnImmagineSenzaFileNonFermaIlDisegno()
+        Dim img As New Immagine With {.NomeFile = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")}
+        Immagini.Add(img)
+        Try
+            Assert.False(img.GetBox3D().IsValid())
+            AggiornaFacceVisibili(New DrawContext With {.X0 = 400, .Y0 = 300, .percZoom = 20, .area = New Size(800, 600)})
+        Finally
+            Immagini.Remove(img)
+        End Try
+    End Sub
 End Class
