@@ -89,8 +89,8 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@Beta", o.Beta)
             cmd.Parameters.AddWithValue("@Gamma", o.Gamma)
             cmd.Parameters.AddWithValue("@Colore", ColorToString(o.ColoreRifObj))
-            cmd.Parameters.AddWithValue("@Campitura", o.Campitura)
-            cmd.Parameters.AddWithValue("@Immagine", o.Immagine)
+            cmd.Parameters.AddWithValue("@Campitura", If(o.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Immagine", If(o.Immagine, ""))
             ' Booleans are stored as 1/0; the readers turn them back with CInt(...) <> 0 and
             ' CBool.
             cmd.Parameters.AddWithValue("@MostraFacceNascoste", If(o.MostraFacceNascoste, 1, 0))
@@ -168,8 +168,8 @@ Partial Public Module ModFileDB
             cmd.Parameters.AddWithValue("@Beta", o.Beta)
             cmd.Parameters.AddWithValue("@Gamma", o.Gamma)
             cmd.Parameters.AddWithValue("@Colore", ColorToString(o.ColoreRifObj))
-            cmd.Parameters.AddWithValue("@Campitura", o.Campitura)
-            cmd.Parameters.AddWithValue("@Immagine", o.Immagine)
+            cmd.Parameters.AddWithValue("@Campitura", If(o.Campitura, ""))
+            cmd.Parameters.AddWithValue("@Immagine", If(o.Immagine, ""))
             cmd.Parameters.AddWithValue("@Mostra", If(o.MostraFacceNascoste, 1, 0))
             cmd.Parameters.AddWithValue("@ZOrder", o.ZOrder)
             cmd.Parameters.AddWithValue("@Hide", If(o.Hide, 1, 0))
