@@ -457,4 +457,18 @@ Public Class FinestraTests
             f.TShome.PerformClick()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub UnaSuperficieDalComandoSiAnnullaDallaListaEDalFile()
+        f.TSsuperficie.PerformClick()
+        Scrivi("0;0;0")
+        Scrivi("10;0;0")
+        Scrivi("10;10;0")
+        ModDraw3D.CancellaComando()
+        Dim id = Assert.Single(Superfici).ID
+
+        f.TSundo.PerformClick()
+        Assert.Empty(Superfici)
+        Assert.Null(DB_LeggiSuperficie(id))
+    End Sub
 End Class

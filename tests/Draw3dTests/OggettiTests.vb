@@ -269,4 +269,29 @@ Public Class OggettiTests
             Immagini.Remove(img)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub UnCompostoGiratoGiraAncheIlCompostoCheContiene()
+        Dim esterno As New OggettoComposto With {.Gamma = 90}
+        Dim interno As New OggettoComposto With {.Centro = New Point3D(5, 0, 0)}
+        Dim cuboInterno As New Cubo With {.Posizione = New Point3D(5, 0, 0), .Lato = 1}
+        interno.Figli.Add(cuboInterno)
+        esterno.Figli.AddRange({New Cubo With {.Posizione = New Point3D(3, 0, 0), .Lato = 1}, interno})
+
+        ' girato di 90° attorno all'origine come il figlio diretto: da x 5..6 a y 5..6
+        Dim punti = esterno.GeneraFacce().Where(Function(f) f.OggettoOrigine Is cuboInterno).SelectMany(Function(f) f.Punti3D).ToList()
+        Assert.NotEmpty(punti)
+        Assert.All(punti, Sub(p)
+                              Assert.InRange(p.X, -1.0001, 0.0001)
+                              Assert.InRange(p.Y, 4.9999, 6.0001)
+                          End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LeEquazioniDiUnaCurvaLegganoS2ComeSPer2EIlMenoPrimaDellaPotenza()
+        Dim c As New Curva With {.ExprX = "s2", .ExprY = "-2^2", .ExprZ = "0"}
+        Assert.True(c.Compila(), c.LastError)
+        Assert.Equal(6, TinyExprS.Expression("s2").Eval(3), 6)
+        Assert.Equal(-4, TinyExprS.Expression("-2^2").Eval(0), 6)
+    End Sub
 End Class
