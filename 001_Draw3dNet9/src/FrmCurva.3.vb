@@ -45,8 +45,8 @@ Partial Public Class FrmCurva
         If IsNumeric(TxtSpessore.Text) Then spess = TxtSpessore.Text
         spess *= 20
         If spess < 1.3 Then spess = 1.3
-        Using pen As New Pen(BtnColore.BackColor, spess)
-        Using penAlpha As New Pen(ModificaLuminositaColore(BtnColore.BackColor, 1.2), spess)
+        Dim pen As New Pen(BtnColore.BackColor, spess)
+        Dim penAlpha As New Pen(ModificaLuminositaColore(BtnColore.BackColor, 1.2), spess)
         Select Case Tipo
             ' The end point lies beyond the box, so the line spans the full width.
             Case "Continua" : g.DrawLine(pen, 0, Y0, 2 * area.Width, Y0)
@@ -56,8 +56,8 @@ Partial Public Class FrmCurva
             ' The semitransparent sample is drawn in the colour lightened by factor 1.2.
             Case "Semitrasparente" : g.DrawLine(penAlpha, 0, Y0, 2 * area.Width, Y0)
         End Select
-        End Using
-        End Using
+        pen.Dispose()
+        penAlpha.Dispose()
     End Sub
 #End Region
 

@@ -218,7 +218,7 @@ Public Class TutorialCard
         Dim radius As Integer = 8
 
         ' Path bordo
-        Using path = New GraphicsPath()
+        Dim path = New GraphicsPath()
         path.AddArc(rect.Left, rect.Top, radius, radius, 180, 90)
         path.AddArc(rect.Right - radius, rect.Top, radius, radius, 270, 90)
         path.AddArc(rect.Right - radius, rect.Bottom - radius, radius, radius, 0, 90)
@@ -254,7 +254,7 @@ Public Class TutorialCard
         Using pen = New Pen(If(hovered, Color.FromArgb(60, 120, 255), Color.FromArgb(160, 165, 180)), If(hovered, 2.0F, 1.5F))
             g.DrawPath(pen, path)
         End Using
-        End Using
+        path.Dispose()
 
     End Sub
 
