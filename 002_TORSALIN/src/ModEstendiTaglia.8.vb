@@ -112,15 +112,15 @@ Partial Public Module ModEstendiTaglia
 
             'se punti = LoopChiuso (superficie) devono prevedere 1 segmento meno dei punti
 
-            Dim IsAperto As Boolean =
+            Dim IsChiuso As Boolean =
                     Not (TypeOf FacciaT.OggettoOrigine Is Linea) AndAlso
                     Not (TypeOf FacciaT.OggettoOrigine Is Polilinea) AndAlso
                     Not (TypeOf FacciaT.OggettoOrigine Is Arco)     ' se voleste includere gli archi
 
             ' Questo è il numero di segmenti reali da creare
-            Dim countSeg As Integer = If(IsAperto, n, n - 1)
+            Dim countSeg As Integer = If(IsChiuso, n, n - 1)
 
-            ' IsAperto is True for every origin other than Linea, Polilinea and Arco. Those get
+            ' IsChiuso is True for every origin other than Linea, Polilinea and Arco. Those get
             ' countSeg = n edges, with the last one wrapping to pts(0); the three listed kinds get
             ' n - 1.
             Dim allPointsThisPlane As Boolean = True
@@ -139,7 +139,7 @@ Partial Public Module ModEstendiTaglia
                 ' I‐esimo segmento target è esattamente [ pts(i) → pts(i+1) ] (o [pts(i) → pts((i+1) Mod n)] se chiuso)
                 For i As Integer = 0 To countSeg - 1
                     ' indice “next” a seconda che il target sia CHIUSO o APERTO
-                    Dim j As Integer = If(IsAperto, (i + 1) Mod n, i + 1)
+                    Dim j As Integer = If(IsChiuso, (i + 1) Mod n, i + 1)
 
                     'annulla il problema SCARTO i segmenti troppo Corti
                     If ModD3d25.Distanza(pts(i), pts(j)) > 0.00001F Then
@@ -187,7 +187,7 @@ Partial Public Module ModEstendiTaglia
             ' If the last point repeats pts(0), or the origin is a Linea, Polilinea or Arco, edges
             ' run i = 0..n-2 and pts(n-1) is never a start point; otherwise i runs to n-1, and the
             ' edge from pts(n-1) back to pts(0) is also tested.
-            If (pts(0) = pts(n - 1)) OrElse Not IsAperto Then
+            If (pts(0) = pts(n - 1)) OrElse Not IsChiuso Then
                 vertCount = n - 2
             Else
                 vertCount = n - 1
