@@ -283,16 +283,16 @@ Partial Public Class FrmCurva
                 Exit Sub
             End If
 
-            Dim SÈ As String = "(" & r0.ToString("0.#####") & "+" & M.ToString("0.#####") & "*s)"
-            Dim rho As String = (Math.Sqrt(1 - M ^ 2) / M).ToString("0.####") & "*(asinh(" & SÈ & "/" & K.ToString("0.#####") & ")-asinh(" & r0.ToString("0.#####") & "/" & K.ToString("0.#####") & "))"
+            Dim raggioS As String = "(" & r0.ToString("0.#####") & "+" & M.ToString("0.#####") & "*s)"
+            Dim rho As String = (Math.Sqrt(1 - M ^ 2) / M).ToString("0.####") & "*(asinh(" & raggioS & "/" & K.ToString("0.#####") & ")-asinh(" & r0.ToString("0.#####") & "/" & K.ToString("0.#####") & "))"
 
             txtMsgElica2.Text = ""
 
-            ' -r0 shifts the start to the origin. At s = 0, SÈ = r0 and rho = k*(asinh(r0/K) -
+            ' -r0 shifts the start to the origin. At s = 0, raggioS = r0 and rho = k*(asinh(r0/K) -
             ' asinh(r0/K)) = 0, so X = -r0 + r0*cos(0) = 0, Y = 0 and Z = 0. r0 goes through the
-            ' same "0.#####" rounding as in SÈ so the two terms cancel exactly.
-            Dim ParamX As String = CStr(-CDbl(r0.ToString("0.#####"))) & "+" & SÈ & "*cos(" & rho & ")"
-            Dim ParamY As String = SÈ & "*sin(" & rho & ")"
+            ' same "0.#####" rounding as in raggioS so the two terms cancel exactly.
+            Dim ParamX As String = CStr(-CDbl(r0.ToString("0.#####"))) & "+" & raggioS & "*cos(" & rho & ")"
+            Dim ParamY As String = raggioS & "*sin(" & rho & ")"
             Dim ParamZ As String = K.ToString("0.#####") & "*" & rho
 
             ' A negative M, r0 or K would print as "+-". For example, r0 = 4, r1 = 2 and s1 = 10
