@@ -431,18 +431,18 @@ Partial Public Class FrmDraw
     Private Sub PiramideToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PiramideToolStripMenuItem.Click
         ' FrmConoP serves both pyramid and cone. This command sets IDPiramide, the cone command
         ' sets IDCono.
-        Dim diraggio As New FrmConoP With {.IDPiramide = -1, _
+        Dim piramide As New FrmConoP With {.IDPiramide = -1, _
                                            .Text = "Piramide"}
-        diraggio.ShowDialog()
-        diraggio.Dispose()
+        piramide.ShowDialog()
+        piramide.Dispose()
         refreshDraw()
     End Sub
 
     Private Sub ConoToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ConoToolStripMenuItem.Click
-        Dim diraggio As New FrmConoP With {.IDCono = -1, _
-                                           .Text = "Cono"}
-        diraggio.ShowDialog()
-        diraggio.Dispose()
+        Dim cono As New FrmConoP With {.IDCono = -1, _
+                                       .Text = "Cono"}
+        cono.ShowDialog()
+        cono.Dispose()
         refreshDraw()
     End Sub
 
