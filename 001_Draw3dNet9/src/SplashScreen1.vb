@@ -28,7 +28,7 @@ Public Class SplashScreen1
         Loop
         If My.Settings.UltimiFile IsNot Nothing Then
             For i As Integer = My.Settings.UltimiFile.Count - 1 To 0 Step -1
-                ' AggiornaUltimiFile registra anche il nome vuoto (nessun progetto aperto): non è un progetto
+                ' un nome vuoto, scritto da versioni precedenti di AggiornaUltimiFile, non è un progetto
                 If My.Settings.UltimiFile(i) = "" Then Continue For
                 Dim Card As New RecentFileCard With {.FilePath = My.Settings.UltimiFile(i)}
                 AddHandler Card.OpenRequested, Sub(Percorso) Card_OpenRequested(Card, Percorso)
