@@ -579,14 +579,11 @@ Public Class FrmCilindro
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         OpenFileDialog1.InitialDirectory = ModD3d25.DirFileImage.ToString
         OpenFileDialog1.FileName = TxtFileImmagine.Text
-        OpenFileDialog1.ShowDialog(Me)
+        If OpenFileDialog1.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
         ' Only the file name is kept; the image is copied into DirFileImage and referenced by name
-        ' from there. Copy errors, such as the file already existing there, are ignored.
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
+        ' from there. A failed copy keeps the previous name.
         If OpenFileDialog1.FileName <> "" Then
-            On Error Resume Next
-            My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, ModD3d25.DirFileImage + OpenFileDialog1.SafeFileName)
-            On Error GoTo 0
+            If CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
     End Sub
 
