@@ -265,11 +265,8 @@ Partial Public Class FrmDraw
 
 
 
-        Dim W2 As Single = PictureBox1.Width / 2
-        Dim H2 As Single = PictureBox1.Height / 2
-
         ' Sample the centre point before any angle changes, so it is taken in the old view.
-        Dim P As Point3D = InvertiCoordinate(W2, H2, Nothing)
+        Dim P As Point3D = CentroVista()
 
         Select Case Tipo
             Case "Alto"
@@ -353,17 +350,19 @@ Partial Public Class FrmDraw
         End If
 
         ' Re-project the sampled point with the new angles and move the origin by the gap.
-        ' Example: in a 500x400 box (W2=250, H2=200), P2=(300,180) gives X0 -= 50 and Y0 += 20.
-        Dim P2 = Proietta(Ruota3Dglobale(P, DCglobale), DCglobale)
-        DCglobale.X0 += (W2 - P2.X)
-        DCglobale.Y0 += (H2 - P2.Y)
+        RicentraVista(P)
 
     End Sub
 
+    ''' <summary>The world point under the centre of the picture box, in the current view.</summary>
     Private Function CentroVista() As Point3D
         Return InvertiCoordinate(PictureBox1.Width / 2, PictureBox1.Height / 2, Nothing)
     End Function
 
+    ''' <summary>
+    ''' Moves X0/Y0 so that P, projected with the current angles, lies at the centre of the picture
+    ''' box. Example: in a 500x400 box, P projected at (300,180) gives X0 -= 50 and Y0 += 20.
+    ''' </summary>
     Private Sub RicentraVista(P As Point3D)
         Dim P2 = Proietta(Ruota3Dglobale(P, DCglobale), DCglobale)
         DCglobale.X0 += (PictureBox1.Width / 2 - P2.X)
