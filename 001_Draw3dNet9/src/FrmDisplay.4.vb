@@ -322,20 +322,7 @@ Partial Public Class FrmDisplay
         Dim result As DialogResult = Me.OpenFileDialog1.ShowDialog
 
         If result = DialogResult.OK Then
-            Dim sourceFile As String = Me.OpenFileDialog1.FileName
-            Dim destFile As String = System.IO.Path.Combine(TORSALIN.ModD3d25.DirFileImage, OpenFileDialog1.SafeFileName)
-
-            ' No copy is made when the file already is in that folder; the comparison ignores
-            ' case, as Windows paths do.
-            If Not sourceFile.Equals(destFile, StringComparison.OrdinalIgnoreCase) Then
-                Try
-                    My.Computer.FileSystem.CopyFile(sourceFile, destFile, True)
-                Catch ex As Exception
-                    MessageBox.Show(Me, ex.Message)
-                    Exit Sub
-                End Try
-            End If
-
+            If Not CopiaInDirFileImage(Me.OpenFileDialog1.FileName, Me.Text) Then Exit Sub
             Me.TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
     End Sub

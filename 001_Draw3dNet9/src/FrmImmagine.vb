@@ -97,21 +97,9 @@ Public Class FrmImmagine
         OpenFileDialog1.InitialDirectory = ModD3d25.DirFileImage
         OpenFileDialog1.FileName = TxtFileImmagine.Text
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-            Dim sourceFile As String = OpenFileDialog1.FileName
-            Dim expectedDir As String = ModD3d25.DirFileImage
-            Dim targetFile As String = System.IO.Path.Combine(expectedDir, OpenFileDialog1.SafeFileName)
-            ' The case-insensitive comparison avoids copying a file onto itself when it was picked
-            ' from the image directory. Only the bare file name is stored, so the image is looked
-            ' up in DirFileImage.
-            If Not sourceFile.Equals(targetFile, StringComparison.OrdinalIgnoreCase) Then
-                Try
-                    ' An existing file with the same name in the image directory is overwritten.
-                    My.Computer.FileSystem.CopyFile(sourceFile, targetFile, True)
-                Catch ex As Exception
-                    MsgBox(ex.Message, MsgBoxStyle.Critical, Me.Text)
-                    Exit Sub
-                End Try
-            End If
+            ' Only the bare file name is stored, so the image is looked up in DirFileImage. A file
+            ' picked elsewhere is copied there, overwriting one with the same name.
+            If Not CopiaInDirFileImage(OpenFileDialog1.FileName, Me.Text) Then Exit Sub
             TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         End If
     End Sub

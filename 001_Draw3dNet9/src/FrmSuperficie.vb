@@ -645,19 +645,8 @@ Public Class FrmSuperficie
         ' Only the bare file name is stored. The image is copied into DirFileImage, overwriting a
         ' file of the same name, unless it already comes from there. If the copy fails, the user
         ' is told and the previous name is kept.
-        Dim filePrecedente As String = TxtFileImmagine.Text
-        TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
         If OpenFileDialog1.FileName = "" Then Exit Sub
-        Try
-            ' DirFileImage and the name are joined directly, so DirFileImage must end with a path
-            ' separator.
-            If OpenFileDialog1.FileName <> DirFileImage + OpenFileDialog1.SafeFileName Then
-                My.Computer.FileSystem.CopyFile(OpenFileDialog1.FileName, DirFileImage + OpenFileDialog1.SafeFileName, True)
-            End If
-        Catch ex As Exception
-            MsgBox("Impossibile copiare l'immagine nella cartella immagini." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, Text)
-            TxtFileImmagine.Text = filePrecedente
-        End Try
+        If CopiaInDirFileImage(OpenFileDialog1.FileName, Text) Then TxtFileImmagine.Text = OpenFileDialog1.SafeFileName
     End Sub
 
     Private Sub BtnApply_Click(sender As Object, e As EventArgs) Handles BtnApply.Click
