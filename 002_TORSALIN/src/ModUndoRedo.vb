@@ -37,9 +37,10 @@ Public Module ModUndoRedo
         If UndoRedoInCorso OrElse ProprietaInCorso Then Exit Sub
 
         ' Mantengo solo la storia fino alla posizione corrente + 1
-        If PosizioneUR >= 0 AndAlso PosizioneUR < RegistroUndoRedo.Count - 1 Then
+        If PosizioneUR < RegistroUndoRedo.Count - 1 Then
             ' Drop the redo branch before appending. Example: 5 rows with PosizioneUR = 2 removes
-            ' indexes 3 and 4 (5 - 3 = 2 rows), so the new row becomes index 3.
+            ' indexes 3 and 4 (5 - 3 = 2 rows), so the new row becomes index 3; with every row
+            ' undone (PosizioneUR = -1) all of them go.
             RegistroUndoRedo.RemoveRange(PosizioneUR + 1, RegistroUndoRedo.Count - (PosizioneUR + 1))
         End If
 

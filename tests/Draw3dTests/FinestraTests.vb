@@ -258,6 +258,15 @@ Public Class FinestraTests
         f.TSredo.PerformClick()
         Assert.Equal(10, Assert.Single(Cubi).Lato, 4)
         Assert.NotNull(DB_LeggiCubo(Cubi(0).ID))
+
+        ' annullato tutto, un'azione nuova toglie la storia da ripetere: il cubo non torna più
+        f.TSundo.PerformClick()
+        Linea("0;0;0", "5;5;0")
+        f.TSundo.PerformClick() : f.TSundo.PerformClick()
+        f.TSredo.PerformClick() : f.TSredo.PerformClick()
+        Assert.Empty(Cubi)
+        Assert.Null(DB_LeggiCubo(id))
+        Assert.Single(Linee)
     End Sub
 
     <Fact>
