@@ -336,8 +336,8 @@ Public Class TinyExprS
             Return False
         End If
 
-        ' 2-bis) Vietiamo la virgola tra cifre (es. 3,14): usa il punto
-        If System.Text.RegularExpressions.Regex.IsMatch(e, "(?<=\d),(?=\d)") Then
+        ' 2-bis) Vietiamo la virgola tra cifre (es. 3,14): usa il punto (non quella fra gli argomenti di pow(2,3))
+        If System.Text.RegularExpressions.Regex.Matches(e, "(?<=\d),(?=\d)").Cast(Of System.Text.RegularExpressions.Match).Any(Function(m) Not InArgomentiFun2(e, m.Index)) Then
             err = "Usa il punto come separatore decimale (es. 3.14, non 3,14)."
             Return False
         End If
@@ -422,8 +422,29 @@ Public Class TinyExprS
     End Function
 
     ''' <summary>
+    ''' True when the comma at pos stands directly inside the parentheses of a two-argument
+    ''' function (pow, min, max, atan2), where it separates the arguments.
+    ''' </summary>
+    Private Shared Function InArgomentiFun2(e As String, pos As Integer) As Boolean
+        Dim livello As Integer = 0
+        For i = pos - 1 To 0 Step -1
+            If e(i) = ")"c Then livello += 1
+            If e(i) = "("c Then
+                If livello > 0 Then
+                    livello -= 1
+                Else
+                    Dim prima = e.Substring(0, i).TrimEnd()
+                    Return Fun2.Keys.Any(Function(k) prima.EndsWith(k, StringComparison.OrdinalIgnoreCase))
+                End If
+            End If
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Null becomes empty. π is replaced before the rules, so 2π ends as 2*pi. A comma between
-    ''' digits becomes a point: 3,14 gives 3.14. The rules run in order, each on the previous
+    ''' digits becomes a point: 3,14 gives 3.14, but pow(2,3) keeps the comma that separates its
+    ''' arguments (also min, max, atan2). The rules run in order, each on the previous
     ''' result: 2s(s) becomes 2*s(s) and then 2*s*(s). Rule 1 also inserts '*' before e, so 2e and
     ''' 2exp(s) become 2*e and 2*exp(s).
     ''' </summary>
@@ -431,7 +452,8 @@ Public Class TinyExprS
         Dim e = If(expr, "").Trim()
         e = e.Replace("π", "pi")
         ' Comodità didattica |> decimale con virgola impropriamente usato è forzato come punto decimale
-        e = System.Text.RegularExpressions.Regex.Replace(e, "(?<=\d),(?=\d)", ".")
+        ' ...ma non la virgola che separa gli argomenti di pow, min, max, atan2: pow(2,3) resta pow(2,3)
+        e = System.Text.RegularExpressions.Regex.Replace(e, "(?<=\d),(?=\d)", Function(m) If(InArgomentiFun2(e, m.Index), ",", "."))
         ' NIENTE PANICO se scordassi il moltiplicatore....se lo aggiungo io ...
         ' ...così, per comodità, posso passare $2S$ oppure 2 * s* oppure pi oppure PI, ecc, dando per scontato che ci vada
         ' un moltiplicazione esplicita per operazione...io lo metto in automatico. In tal senso LEGGIBILITA' prima di tutto.

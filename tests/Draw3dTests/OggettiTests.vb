@@ -288,10 +288,13 @@ Public Class OggettiTests
     End Sub
 
     <Fact>
-    Public Sub LeEquazioniDiUnaCurvaLegganoS2ComeSPer2EIlMenoPrimaDellaPotenza()
-        Dim c As New Curva With {.ExprX = "s2", .ExprY = "-2^2", .ExprZ = "0"}
+    Public Sub LeEquazioniDiUnaCurvaLegganoS2ComeSPer2IlMenoPrimaDellaPotenzaEPowDiDueNumeri()
+        Dim c As New Curva With {.ExprX = "s2", .ExprY = "-2^2", .ExprZ = "pow(2,3)*s"}
         Assert.True(c.Compila(), c.LastError)
         Assert.Equal(6, TinyExprS.Expression("s2").Eval(3), 6)
         Assert.Equal(-4, TinyExprS.Expression("-2^2").Eval(0), 6)
+        ' la virgola fra due cifre resta separatore decimale fuori dagli argomenti di pow/min/max/atan2
+        Assert.Equal(8.6, TinyExprS.Expression("pow(2,3)+max(0,6)/10").Eval(0), 6)
+        Assert.Equal(7, TinyExprS.Expression("3,5*s").Eval(2), 6)
     End Sub
 End Class
