@@ -470,6 +470,8 @@ Partial Public Module ModEstendiTaglia
         Dim path As New List(Of (Point3D, Point3D))
         path.Add(source(0))
         source.RemoveAt(0)
+        ' Indice in path del primo segmento della catena in costruzione
+        Dim inizio As Integer = 0
 
         While source.Count > 0
 
@@ -494,8 +496,22 @@ Partial Public Module ModEstendiTaglia
                 End If
             Next
 
-            ' Nessuno contiguo → interrompiamo (oppure potremmo gestire il salto)
-            If bestIndex < 0 OrElse bestDist > 0.00005F Then Exit While
+            ' Nessuno contiguo alla fine → si cerca un segmento contiguo all'inizio della catena
+            ' (il primo segmento può stare a metà); se manca anche lì, il salto apre una catena nuova
+            If bestIndex < 0 OrElse bestDist > 0.00005F Then
+                Dim capo As Point3D = path(inizio).Item1
+                Dim iPrima As Integer = source.FindIndex(Function(s) Distanza(capo, s.Item1) <= 0.00005F OrElse Distanza(capo, s.Item2) <= 0.00005F)
+                If iPrima < 0 Then
+                    inizio = path.Count
+                    path.Add(source(0))
+                    source.RemoveAt(0)
+                Else
+                    Dim sp = source(iPrima)
+                    source.RemoveAt(iPrima)
+                    path.Insert(inizio, If(Distanza(capo, sp.Item2) <= 0.00005F, sp, (sp.Item2, sp.Item1)))
+                End If
+                Continue While
+            End If
 
             Dim seg = source(bestIndex)
             source.RemoveAt(bestIndex)

@@ -247,6 +247,16 @@ Public Class LibreriaTests
     End Sub
 
     <Fact>
+    Public Sub OrdinaSegmentiPerContiguitaTieneTuttiISegmentiAncheDaMetaCatenaEDaDueCatene()
+        Dim p = Function(x As Double) New Point3D(x, 0, 0)
+        Dim testo = Function(segs As List(Of (Point3D, Point3D))) String.Join(" ", segs.Select(Function(s) $"{s.Item1.X}-{s.Item2.X}"))
+        ' il primo segmento sta a metà della catena 0-1-2-3
+        Assert.Equal("0-1 1-2 2-3", testo(ModEstendiTaglia.OrdinaSegmentiPerContiguita(New List(Of (Point3D, Point3D)) From {(p(1), p(2)), (p(1), p(0)), (p(2), p(3))})))
+        ' due catene staccate: la seconda segue la prima
+        Assert.Equal("0-1 1-2 5-6", testo(ModEstendiTaglia.OrdinaSegmentiPerContiguita(New List(Of (Point3D, Point3D)) From {(p(0), p(1)), (p(5), p(6)), (p(2), p(1))})))
+    End Sub
+
+    <Fact>
     Public Sub SpecchioDiUnCompostoSelezionatoColSuoFiglioLoSpecchiaUnaVolta()
         NuovoProgetto()
         Dim l As New Linea With {.Punto1 = New Point3D(1, 0, 0), .Punto2 = New Point3D(2, 0, 0)}
