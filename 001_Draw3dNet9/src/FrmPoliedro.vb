@@ -596,6 +596,12 @@ Public Class FrmPoliedro
             ' Face text is a comma-separated list of 1-based vertex numbers, such as "1,2,3,4".
             ' Spaces around each number are trimmed.
             Dim ss() As String = TxtFaccia.Text.Split(","c)
+            ' A part that is empty or not a whole number, such as in "1,2," or "1,a", is refused
+            ' with a message.
+            If ss.Any(Function(s) Not Integer.TryParse(s.Trim, 0)) Then
+                MsgBox("Inserisci i numeri dei Vertici separati da virgola, es. 1,2,3.", MsgBoxStyle.Critical, BtnRegFaccia.Text & " Faccia")
+                Exit Sub
+            End If
             Dim indici() As Integer = ss.Select(Function(s) CInt(s.Trim)).ToArray
             ' Validation counts rows in ListViewVertici, so the list must stay in step with
             ' Oggetto.Vertici.

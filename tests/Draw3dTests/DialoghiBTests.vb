@@ -62,7 +62,7 @@ Public Class DialoghiBTests
                                      compila(f)
                                  Catch ex As Exception
                                      errori.Add(ex.ToString())
-                                     f.Close()
+                                     f.Close() : f.Hide()     ' Hide: una scheda che rifiuta la chiusura (pannello aperto) non resta modale
                                  End Try
                              End Sub)
         apri()
@@ -197,6 +197,10 @@ Public Class DialoghiBTests
                 Next
                 f.BtnAnnullaVertice.PerformClick()
                 f.TSaddFaccia.PerformClick()
+                ' una parte vuota nel testo della faccia: un messaggio, e la scheda resta aperta
+                f.TxtFaccia.Text = "1,2,"
+                f.BtnRegFaccia.PerformClick()
+                Assert.Single(messaggi) : messaggi.Clear()
                 For Each fc In {"1,2,3", "1,2,4", "2,3,4", "1,3,4"}
                     f.TxtFaccia.Text = fc
                     f.BtnRegFaccia.PerformClick()
